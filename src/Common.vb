@@ -33,6 +33,7 @@ Module Common
     Public Const SWP_NOMOVE As Integer = &H2
     Public Const SWP_NOACTIVATE As Integer = &H10
     Public Const SWP_SHOWWINDOW As Integer = &H40
+    Public Const WM_SETTEXT As Integer = &HC
 
     Public SetFormonTop As Boolean
 
@@ -54,9 +55,9 @@ Module Common
      ByVal nSize As Integer,
      ByVal lpFileName As String) As Integer
 
-    Public Declare Auto Function FindWindow Lib "user32.dll" Alias "FindWindow" (
-     ByVal lpClassName As String,
-     ByVal lpWindowName As String) As IntPtr
+    <DllImport("user32.dll", EntryPoint:="FindWindow", CharSet:=CharSet.Auto)>
+    Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    End Function
 
     <DllImport("user32.dll", EntryPoint:="SendMessage")>
     Public Function SendMessage(ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
@@ -309,6 +310,10 @@ Startover:
         QRZHTTPBaseCallsignURL = GetSettings(tmp1, Tmp)
         If Debugging = True Then DebugLog("QRZHTTPBaseCallsignURL -> ", QRZHTTPBaseCallsignURL)
 
+        HamQTHBaseLoginURL = GetSettings("HamQTHLoginURL", "http://www.hamqth.com/xml.php?u=xxxxx&p=yyyyy")
+        HamQTHBaseCallsignURL = GetSettings("HamQTHCallsignURL", "http://www.hamqth.com/xml.php?id=xxxxx&callsign=yyyyy&prg=L32Lookups")
+        HamQTHBaseBioURL = GetSettings("HamQTHBioURL", "http://www.hamqth.com/xml_bio.php?id=xxxxx&callsign=yyyyy&strip_html=1")
+
 
         If LookupNum = 1 Then ' XML lookup: check the session and log in again if necessary
             Tmp = "XMLSessionKey"
@@ -349,7 +354,7 @@ Startover:
                 QrzLookupForm.Webbrowser.Top = QrzLookupForm.ToolStrip1.Top + QrzLookupForm.ToolStrip1.Height + 2
                 QrzLookupForm.Webbrowser.Width = QrzLookupForm.Width - 20
                 QrzLookupForm.Webbrowser.Height = QrzLookupForm.Height - (QrzLookupForm.ToolStrip1.Top + QrzLookupForm.ToolStrip1.Height + 41)
-            Case 1
+            Case 1, 3
                 QrzLookupForm.ToolStrip1.Visible = False
                 QrzLookupForm.Webbrowser.Visible = False
                 QrzLookupForm.WebSource.Visible = False
@@ -376,8 +381,6 @@ Startover:
                 If Dir(File) <> "" Then Kill(File)
                 QrzLookupForm.BioBrowser.Source = New System.Uri("about:blank")
             Case 2
-
-            Case 3
 
             Case 4
 

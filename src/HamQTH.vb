@@ -75,7 +75,7 @@ Friend Module HamQTH
 
             ' An empty table throws here. The catch below then shows it as an XML Error.
             dr = QRZData.Tables("HamQTH").Rows(0)
-            wndQRZLookup.Lversion.Text = QRZField(dr, "version")
+            QrzLookupForm.Lversion.Text = QRZField(dr, "version")
 
             ' Parse for session
             If InStr(xml, "session") > 0 Then
@@ -94,7 +94,7 @@ Friend Module HamQTH
                         ' isOnline follows only the session id. getCallsign and HamQTHdoLogin rely
                         ' on it to decide whether a login is needed.
                         If xmlSession.Length > 0 Then isOnline = True Else isOnline = False
-                        wndQRZLookup.LSubExp.Text = ""
+                        QrzLookupForm.LSubExp.Text = ""
                         Exit Sub
 
                     Case InStr(xml, "error") > 0
@@ -106,17 +106,17 @@ Friend Module HamQTH
                                 ' The trailing "|" ends the record. The logger still gets a record
                                 ' for an unknown call.
                                 LogRecord = LookupCall & " not found in lookup database|"
-                                wndQRZLookup.SendtoLogger32()
+                                QrzLookupForm.SendtoLogger32()
                                 ' Clearing runs after sending, so the not-found text below is all
                                 ' the window shows.
                                 clearGroup()
-                                wndQRZLookup.Lcall.Text = LookupCall
-                                wndQRZLookup.Lfullname.Text = "Not found in DataBase!"
+                                QrzLookupForm.Lcall.Text = LookupCall
+                                QrzLookupForm.Lfullname.Text = "Not found in DataBase!"
                                 Exit Sub
                             End If
 
                             If InStr(xmlError, "Session does not exist or expired") > 0 Then
-                                QRZ.doLogin()
+                                HamQTHdoLogin()
 
                             Else
                                 MsgBox("HamQTH has returned the following Error Message." & vbCrLf & xmlError, MsgBoxStyle.Critical, "Error Message")
@@ -138,16 +138,16 @@ Friend Module HamQTH
     ''' </summary>
     Private Sub clearGroup()
 
-        For Each Ctl As Control In wndQRZLookup.GroupBox1.Controls
+        For Each Ctl As Control In QrzLookupForm.GroupBox1.Controls
             If Ctl.Tag = "x" Then Ctl.Text = ""
         Next
-        For Each Ctl As Control In wndQRZLookup.GroupBox2.Controls
+        For Each Ctl As Control In QrzLookupForm.GroupBox2.Controls
             If Ctl.Tag = "x" Then Ctl.Text = ""
         Next
-        For Each Ctl As Control In wndQRZLookup.GroupBox3.Controls
+        For Each Ctl As Control In QrzLookupForm.GroupBox3.Controls
             If Ctl.Tag = "x" Then Ctl.Text = ""
         Next
-        wndQRZLookup.Refresh()
+        QrzLookupForm.Refresh()
     End Sub
 
     Private Sub WriteBox()
@@ -213,54 +213,54 @@ Friend Module HamQTH
         AppendField(QRZField(dr, "iota"))
         fname = QRZField(dr, "qsl")
         AppendField(fname)
-        wndQRZLookup.Lmqsl.Text = fname
+        QrzLookupForm.MqslLabel.Text = fname
         fname = QRZField(dr, "lotw")
         AppendField(fname)
-        wndQRZLookup.Llotw.Text = fname
+        QrzLookupForm.Llotw.Text = fname
         fname = QRZField(dr, "eqsl")
         AppendField(fname)
-        wndQRZLookup.Leqsl.Text = fname
+        QrzLookupForm.EqslLabel.Text = fname
         ' The record is sent before the window labels below are filled.
-        wndQRZLookup.SendtoLogger32()
+        QrzLookupForm.SendtoLogger32()
 
-        wndQRZLookup.Lcall.Text = QRZField(dr, "call")
-        wndQRZLookup.Lfullname.Text = QRZField(dr, "adr_name")
-        If Len(QRZField(dr, "nickname")) > 0 Then
-            wndQRZLookup.NickName.Text = ""
-            wndQRZLookup.NickName.Text = Chr(34) & QRZField(dr, "nickname") & Chr(34)
+        QrzLookupForm.Lcall.Text = QRZField(dr, "callsign")
+        QrzLookupForm.Lfullname.Text = QRZField(dr, "adr_name")
+        If Len(QRZField(dr, "nick")) > 0 Then
+            QrzLookupForm.NickName.Text = ""
+            QrzLookupForm.NickName.Text = Chr(34) & QRZField(dr, "nick") & Chr(34)
         Else
-            wndQRZLookup.NickName.Text = ""
+            QrzLookupForm.NickName.Text = ""
         End If
 
-        wndQRZLookup.Laddr1.Text = QRZField(dr, "adr_street1")
-        wndQRZLookup.Laddr2.Text =
+        QrzLookupForm.Laddr1.Text = QRZField(dr, "adr_street1")
+        QrzLookupForm.Laddr2.Text =
             QRZField(dr, "adr_city") & " " &
             QRZField(dr, "us_state") & " " &
             QRZField(dr, "adr_zip")
-        wndQRZLookup.Lcountry.Text = QRZField(dr, "country")
-        wndQRZLookup.Llat.Text = QRZField(dr, "latitude")
-        wndQRZLookup.Llon.Text = QRZField(dr, "longitude")
-        wndQRZLookup.Lgrid.Text = QRZField(dr, "grid")
-        wndQRZLookup.Lcountry.Text = QRZField(dr, "country")
-        wndQRZLookup.Lcounty.Text = QRZField(dr, "us_county")
-        wndQRZLookup.Lefdate.Text = QRZField(dr, "lic_year")
+        QrzLookupForm.Lcountry.Text = QRZField(dr, "country")
+        QrzLookupForm.Llat.Text = QRZField(dr, "latitude")
+        QrzLookupForm.Llon.Text = QRZField(dr, "longitude")
+        QrzLookupForm.Lgrid.Text = QRZField(dr, "grid")
+        QrzLookupForm.Lcountry.Text = QRZField(dr, "country")
+        QrzLookupForm.Lcounty.Text = QRZField(dr, "us_county")
+        QrzLookupForm.Lefdate.Text = QRZField(dr, "lic_year")
         ' Fields this service does not return are blanked so an earlier lookup does not linger.
-        wndQRZLookup.Lexpdate.Text = ""
-        wndQRZLookup.Lp_call.Text = ""
-        wndQRZLookup.Ltrustee.Text = ""
-        wndQRZLookup.Lclass.Text = ""
-        wndQRZLookup.Lcodes.Text = ""
-        wndQRZLookup.Lqslmgr.Text = QRZField(dr, "qsl_via")
-        wndQRZLookup.Lemail.Text = QRZField(dr, "email")
-        wndQRZLookup.Lu_views.Text = ""
-        wndQRZLookup.Laliases.Text = ""
-        wndQRZLookup.LAreaCode.Text = ""
-        wndQRZLookup.LTimeZone.Text = ""
-        wndQRZLookup.LGMTOffset.Text = QRZField(dr, "utc_offset")
-        wndQRZLookup.LDST.Text = ""
-        wndQRZLookup.Lcqzone.Text = QRZField(dr, "CQ")
-        wndQRZLookup.Lituzone.Text = QRZField(dr, "itu")
-        wndQRZLookup.Liota.Text = QRZField(dr, "iota")
+        QrzLookupForm.Lexpdate.Text = ""
+        QrzLookupForm.Lp_call.Text = ""
+        QrzLookupForm.Ltrustee.Text = ""
+        QrzLookupForm.Lclass.Text = ""
+        QrzLookupForm.Lcodes.Text = ""
+        QrzLookupForm.QslManagerLabel.Text = QRZField(dr, "qsl_via")
+        QrzLookupForm.Lemail.Text = QRZField(dr, "email")
+        QrzLookupForm.Lu_views.Text = ""
+        QrzLookupForm.Laliases.Text = ""
+        QrzLookupForm.LAreaCode.Text = ""
+        QrzLookupForm.LTimeZone.Text = ""
+        QrzLookupForm.LGMTOffset.Text = QRZField(dr, "utc_offset")
+        QrzLookupForm.DstLabel.Text = ""
+        QrzLookupForm.CqZoneLabel.Text = QRZField(dr, "CQ")
+        QrzLookupForm.Lituzone.Text = QRZField(dr, "itu")
+        QrzLookupForm.Liota.Text = QRZField(dr, "iota")
         ' Now see if any picture exist
 
         If Len(QRZField(dr, "picture")) > 0 Then
@@ -268,20 +268,20 @@ Friend Module HamQTH
             ' connection.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             ' The Picture Tab in wndQRZLookup is used to display pictures
-            wndQRZLookup.Imagepb.Image = GetPicture(QRZField(dr, "picture"))
+            QrzLookupForm.Imagepb.Image = GetPicture(QRZField(dr, "picture"))
         Else
             ' If the picture page exists remove it
-            If wndQRZLookup.InfoPages.TabPages.Contains(wndQRZLookup.ImagePage) Then wndQRZLookup.InfoPages.TabPages.Remove(wndQRZLookup.ImagePage)
+            If QrzLookupForm.InfoPages.TabPages.Contains(QrzLookupForm.ImagePage) Then QrzLookupForm.InfoPages.TabPages.Remove(QrzLookupForm.ImagePage)
         End If
 
         ' If there is a Bio reference, display it in a browser window
         Dim Bio As String = QRZField(dr, "bio")
         ' A missing bio field gives "", which is not "0", so the bio page is still loaded.
         If Bio <> "0" Then
-            getbio(wndQRZLookup.Lcall.Text)
+            getbio(QrzLookupForm.Lcall.Text)
         Else
-            If wndQRZLookup.InfoPages.TabPages.Contains(wndQRZLookup.BioPage) Then
-                wndQRZLookup.InfoPages.TabPages.Remove(wndQRZLookup.BioPage)
+            If QrzLookupForm.InfoPages.TabPages.Contains(QrzLookupForm.BioPage) Then
+                QrzLookupForm.InfoPages.TabPages.Remove(QrzLookupForm.BioPage)
             End If
 
         End If
@@ -319,14 +319,16 @@ Friend Module HamQTH
         If Debugging Then DebugLog("GetCallsign xmlsession  -> ", xmlSession)
         url = Replace(url, "yyyyy", cs)
         If Debugging Then DebugLog("GetCallsign URL  -> ", url & "     IsOnline= " & Str(isOnline))
+        Dim session As String = xmlSession
         callQRZ(url)
         ' It retries only if the login set isOnline. Otherwise it returns without writing the
-        ' window.
+        ' window. A new session id means callQRZ logged in again, so the lookup is retried.
         If Not isOnline Then
-            QRZ.doLogin()
+            HamQTHdoLogin()
             If isOnline Then getCallsign(cs)
             Exit Sub
         End If
+        If xmlSession <> session Then getCallsign(cs) : Exit Sub
         WriteBox()
 
     End Sub
@@ -341,7 +343,7 @@ Friend Module HamQTH
         url = Replace(url, "xxxxx", xmlSession)
         url = Replace(url, "yyyyy", cs)
         ' CoreWebView2 must already be initialised, or this throws.
-        wndQRZLookup.BioBrowser.CoreWebView2.Navigate(url)
+        QrzLookupForm.BioBrowser.CoreWebView2.Navigate(url)
 
     End Sub
 

@@ -32,7 +32,7 @@ Module QRZ
         End If
         If LookupData <> "" Then
             File.WriteAllText(biolocalpath, LookupData)
-            wndQRZLookup.BioBrowser.CoreWebView2.Navigate(biolocalpath)
+            QrzLookupForm.BioBrowser.CoreWebView2.Navigate(biolocalpath)
         End If
     End Sub
 
@@ -418,9 +418,9 @@ Module QRZ
 
                 If InStr(Workingtext, "web page</td>") > 0 Then
                     If onEntry Then
-                        tempstr = UCase(Extract(Workingtext, "web page</td>" & vbCrLf & "<td class=di><a href=""", """ target="))
+                        tempstr = UCase(Extract(Workingtext, "web page</td>" & vbCrLf & "<td class=di><a href=", " target="))
                     Else
-                        tempstr = UCase(Extract(Workingtext, "web page</td><td class=di><a href=""", """ target="))
+                        tempstr = UCase(Extract(Workingtext, "web page</td><td class=di><a href=", " target="))
                     End If
                 Else
                     tempstr = ""
@@ -547,9 +547,9 @@ Module QRZ
                 AppendField("Not Available")
 
                 If onEntry Then
-                    tempstr = UCase(Extract(Workingtext, "web page</td>" & vbCrLf & "<td class=di><a href=""", """ target="))
+                    tempstr = UCase(Extract(Workingtext, "web page</td>" & vbCrLf & "<td class=di><a href=", " target="))
                 Else
-                    tempstr = UCase(Extract(Workingtext, "web page</td><td class=di><a href=""", """ target="))
+                    tempstr = UCase(Extract(Workingtext, "web page</td><td class=di><a href=", " target="))
                 End If
 
                 AppendField(tempstr)
@@ -668,7 +668,7 @@ Module QRZ
 
                 ' Refresh the QRZXML version number:
                 dr = QRZData.Tables("QRZDatabase").Rows(0)
-                wndQRZLookup.Lversion.Text = QRZField(dr, "version")
+                QrzLookupForm.Lversion.Text = QRZField(dr, "version")
 
                 dr = QRZData.Tables("Session").Rows(0)
                 If Debugging Then
@@ -689,7 +689,7 @@ Module QRZ
                 Else
                     isOnline = False
                 End If
-                wndQRZLookup.LSubExp.Text = QRZField(dr, "SubExp")
+                QrzLookupForm.LSubExp.Text = QRZField(dr, "SubExp")
                 If Debugging Then
                     DebugLog("XMLSession Update  -->", xmlSession & "     isonline= " & Str(isOnline))
                 End If
@@ -700,10 +700,10 @@ Module QRZ
                     ' The not-found record is sent and the window cleared here.
                     If xmlSession <> "" And InStr(xmlError, "Not found:") > 0 Then
                         LogRecord = LookupCall & " not found in lookup database|"
-                        wndQRZLookup.SendtoLogger32()
+                        QrzLookupForm.SendtoLogger32()
                         clearGroup()
-                        wndQRZLookup.Lcall.Text = LookupCall
-                        wndQRZLookup.Lfullname.Text = "Not found in DataBase!"
+                        QrzLookupForm.Lcall.Text = LookupCall
+                        QrzLookupForm.Lfullname.Text = "Not found in DataBase!"
                         Exit Sub
                     End If
                     ' With no key, a timeout or invalid-key error starts a fresh login. doLogin
@@ -733,25 +733,25 @@ Module QRZ
     ''' Clears only controls tagged "x". Other controls in the three group boxes keep their text.
     ''' </summary>
     Private Sub clearGroup()
-        For Each ctrl As Control In wndQRZLookup.GroupBox1.Controls
+        For Each ctrl As Control In QrzLookupForm.GroupBox1.Controls
             If ctrl.Tag = "x" Then
                 ctrl.Text = ""
             End If
         Next
 
-        For Each ctrl As Control In wndQRZLookup.GroupBox2.Controls
+        For Each ctrl As Control In QrzLookupForm.GroupBox2.Controls
             If ctrl.Tag = "x" Then
                 ctrl.Text = ""
             End If
         Next
 
-        For Each ctrl As Control In wndQRZLookup.GroupBox3.Controls
+        For Each ctrl As Control In QrzLookupForm.GroupBox3.Controls
             If ctrl.Tag = "x" Then
                 ctrl.Text = ""
             End If
         Next
 
-        wndQRZLookup.Refresh()
+        QrzLookupForm.Refresh()
     End Sub
 
     ''' <summary>
@@ -812,7 +812,7 @@ Module QRZ
             End If
             AppendField(tmqsl)
         End If
-        wndQRZLookup.Lmqsl.Text = tmqsl
+        QrzLookupForm.MqslLabel.Text = tmqsl
 
         tempstr = QRZField(rowCS, "lotw")
         If tempstr <> "1" And tempstr <> "0" Then
@@ -826,7 +826,7 @@ Module QRZ
             End If
             AppendField(tmqsl)
         End If
-        wndQRZLookup.Llotw.Text = tmqsl
+        QrzLookupForm.Llotw.Text = tmqsl
 
         tempstr = QRZField(rowCS, "eqsl")
         If tempstr <> "1" And tempstr <> "0" Then
@@ -840,67 +840,67 @@ Module QRZ
             End If
             AppendField(tmqsl)
         End If
-        wndQRZLookup.Leqsl.Text = tmqsl
+        QrzLookupForm.EqslLabel.Text = tmqsl
 
         ' The record is sent before the window labels are filled.
-        wndQRZLookup.SendtoLogger32()
+        QrzLookupForm.SendtoLogger32()
 
-        wndQRZLookup.Lcall.Text = UCase(QRZField(rowCS, "call"))
-        wndQRZLookup.Lfullname.Text = QRZField(rowCS, "fname") & " " & QRZField(rowCS, "name")
+        QrzLookupForm.Lcall.Text = UCase(QRZField(rowCS, "call"))
+        QrzLookupForm.Lfullname.Text = QRZField(rowCS, "fname") & " " & QRZField(rowCS, "name")
         If Len(QRZField(rowCS, "nickname")) > 0 Then
-            wndQRZLookup.NickName.Text = ""
-            wndQRZLookup.NickName.Text = """" & QRZField(rowCS, "nickname") & """"
+            QrzLookupForm.NickName.Text = ""
+            QrzLookupForm.NickName.Text = """" & QRZField(rowCS, "nickname") & """"
         Else
-            wndQRZLookup.NickName.Text = ""
+            QrzLookupForm.NickName.Text = ""
         End If
-        wndQRZLookup.Laddr1.Text = QRZField(rowCS, "addr1")
-        wndQRZLookup.Laddr2.Text = QRZField(rowCS, "addr2") & " " & QRZField(rowCS, "state") & " " & QRZField(rowCS, "zip")
-        wndQRZLookup.Lcountry.Text = QRZField(rowCS, "country")
-        wndQRZLookup.Llat.Text = QRZField(rowCS, "lat")
-        wndQRZLookup.Llon.Text = QRZField(rowCS, "lon")
-        wndQRZLookup.Lgrid.Text = QRZField(rowCS, "grid")
-        wndQRZLookup.Lcountry.Text = QRZField(rowCS, "country")
-        wndQRZLookup.Lcounty.Text = QRZField(rowCS, "county")
-        wndQRZLookup.Lefdate.Text = QRZField(rowCS, "efdate")
-        wndQRZLookup.Lexpdate.Text = QRZField(rowCS, "expdate")
-        wndQRZLookup.Lp_call.Text = QRZField(rowCS, "p_call")
-        wndQRZLookup.Ltrustee.Text = QRZField(rowCS, "trustee")
-        wndQRZLookup.Lclass.Text = QRZField(rowCS, "class")
-        wndQRZLookup.Lcodes.Text = QRZField(rowCS, "codes")
-        wndQRZLookup.Lqslmgr.Text = QRZField(rowCS, "qslmgr")
-        wndQRZLookup.Lemail.Text = QRZField(rowCS, "email")
-        wndQRZLookup.Lu_views.Text = QRZField(rowCS, "u_views")
-        wndQRZLookup.Laliases.Text = QRZField(rowCS, "aliases")
-        wndQRZLookup.LAreaCode.Text = QRZField(rowCS, "AreaCode")
-        wndQRZLookup.LTimeZone.Text = QRZField(rowCS, "TimeZone")
-        wndQRZLookup.LGMTOffset.Text = QRZField(rowCS, "GMTOffset")
-        wndQRZLookup.LDST.Text = QRZField(rowCS, "DST")
-        wndQRZLookup.Lcqzone.Text = QRZField(rowCS, "cqzone")
-        wndQRZLookup.Lituzone.Text = QRZField(rowCS, "ituzone")
-        wndQRZLookup.Liota.Text = QRZField(rowCS, "iota")
+        QrzLookupForm.Laddr1.Text = QRZField(rowCS, "addr1")
+        QrzLookupForm.Laddr2.Text = QRZField(rowCS, "addr2") & " " & QRZField(rowCS, "state") & " " & QRZField(rowCS, "zip")
+        QrzLookupForm.Lcountry.Text = QRZField(rowCS, "country")
+        QrzLookupForm.Llat.Text = QRZField(rowCS, "lat")
+        QrzLookupForm.Llon.Text = QRZField(rowCS, "lon")
+        QrzLookupForm.Lgrid.Text = QRZField(rowCS, "grid")
+        QrzLookupForm.Lcountry.Text = QRZField(rowCS, "country")
+        QrzLookupForm.Lcounty.Text = QRZField(rowCS, "county")
+        QrzLookupForm.Lefdate.Text = QRZField(rowCS, "efdate")
+        QrzLookupForm.Lexpdate.Text = QRZField(rowCS, "expdate")
+        QrzLookupForm.Lp_call.Text = QRZField(rowCS, "p_call")
+        QrzLookupForm.Ltrustee.Text = QRZField(rowCS, "trustee")
+        QrzLookupForm.Lclass.Text = QRZField(rowCS, "class")
+        QrzLookupForm.Lcodes.Text = QRZField(rowCS, "codes")
+        QrzLookupForm.QslManagerLabel.Text = QRZField(rowCS, "qslmgr")
+        QrzLookupForm.Lemail.Text = QRZField(rowCS, "email")
+        QrzLookupForm.Lu_views.Text = QRZField(rowCS, "u_views")
+        QrzLookupForm.Laliases.Text = QRZField(rowCS, "aliases")
+        QrzLookupForm.LAreaCode.Text = QRZField(rowCS, "AreaCode")
+        QrzLookupForm.LTimeZone.Text = QRZField(rowCS, "TimeZone")
+        QrzLookupForm.LGMTOffset.Text = QRZField(rowCS, "GMTOffset")
+        QrzLookupForm.DstLabel.Text = QRZField(rowCS, "DST")
+        QrzLookupForm.CqZoneLabel.Text = QRZField(rowCS, "cqzone")
+        QrzLookupForm.Lituzone.Text = QRZField(rowCS, "ituzone")
+        QrzLookupForm.Liota.Text = QRZField(rowCS, "iota")
 
         bio = QRZField(rowCS, "bio")
 
         ' A bio value of "0" removes the Bio tab. Any other value, including an absent field,
         ' loads the bio page.
         If bio <> "0" Then
-            getbio(wndQRZLookup.Lcall.Text)
+            getbio(QrzLookupForm.Lcall.Text)
         Else
-            If wndQRZLookup.InfoPages.TabPages.Contains(wndQRZLookup.BioPage) Then wndQRZLookup.InfoPages.TabPages.Remove(wndQRZLookup.BioPage)
+            If QrzLookupForm.InfoPages.TabPages.Contains(QrzLookupForm.BioPage) Then QrzLookupForm.InfoPages.TabPages.Remove(QrzLookupForm.BioPage)
         End If
 
         If Len(QRZField(rowCS, "image")) > 0 Then
             ' This setting is process-wide, so it holds for every later ServicePointManager-based
             ' request as well as this image download.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
-            wndQRZLookup.Imagepb.Image = GetPicture(QRZField(rowCS, "image"))
+            QrzLookupForm.Imagepb.Image = GetPicture(QRZField(rowCS, "image"))
         Else
-            If wndQRZLookup.InfoPages.TabPages.Contains(wndQRZLookup.ImagePage) Then wndQRZLookup.InfoPages.TabPages.Remove(wndQRZLookup.ImagePage)
+            If QrzLookupForm.InfoPages.TabPages.Contains(QrzLookupForm.ImagePage) Then QrzLookupForm.InfoPages.TabPages.Remove(QrzLookupForm.ImagePage)
         End If
 
         ' The map tab is removed only when both latitude and longitude are empty.
-        If wndQRZLookup.Llat.Text = "" And wndQRZLookup.Llon.Text = "" Then
-            If wndQRZLookup.InfoPages.TabPages.Contains(wndQRZLookup.MapPage) Then wndQRZLookup.InfoPages.TabPages.Remove(wndQRZLookup.MapPage)
+        If QrzLookupForm.Llat.Text = "" And QrzLookupForm.Llon.Text = "" Then
+            If QrzLookupForm.InfoPages.TabPages.Contains(QrzLookupForm.MapPage) Then QrzLookupForm.InfoPages.TabPages.Remove(QrzLookupForm.MapPage)
         End If
 
     End Sub
@@ -943,14 +943,18 @@ Module QRZ
         If Debugging Then
             DebugLog("GetCallsign URL  -> ", url & "     IsOnline= " & Str(isOnline))
         End If
+        Dim session As String = xmlSession
         callQRZ(url)
         ' When the lookup leaves no session, log in and retry. The retry runs only if the login
-        ' produced a key, so a failed login ends the lookup.
+        ' produced a key, so a failed login ends the lookup. A new key means callQRZ logged in
+        ' again, so the lookup is retried with it.
         If Not isOnline Then
             doLogin()
             If isOnline Then
                 getCallsign(cs)
             End If
+        ElseIf xmlSession <> session Then
+            getCallsign(cs)
         Else
             WriteBox()
         End If
@@ -969,7 +973,7 @@ Module QRZ
             url = QRZXMLBaseBioURL
             url = Replace(url, "xxxxx", xmlSession)
             url = Replace(url, "yyyyy", cs)
-            wndQRZLookup.BioBrowser.Source = New Uri(url)
+            QrzLookupForm.BioBrowser.Source = New Uri(url)
         Catch ex As Exception
             HandleError(ex)
         End Try

@@ -206,7 +206,7 @@ Partial Public Class QrzLookupForm
 	End Function
 
 
-    Private Sub InfoPages_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub InfoPages_SelectedIndexChanged(sender As Object, e As EventArgs) Handles InfoPages.SelectedIndexChanged
         Try
             ' Pages sit 10 pixels below LookupFrame. Example: ToolStrip2 at Top 0 with Height 25
             ' and LookupFrame Height 100 gives Top 137. With a form Height of 460 the pages get
@@ -326,21 +326,21 @@ Partial Public Class QrzLookupForm
 			HandleError(ex)
 		End Try
 	End Sub
-	Private Sub mnuSendBugReports_Click(sender As Object, e As EventArgs)
+	Private Sub mnuSendBugReports_Click(sender As Object, e As EventArgs) Handles mnuSendBugReports.Click, mnuSendBugReports1.Click
 		Dim strlink As String = "mailto:sydaria@sydaria.com?subject=Logger32Lookups v" & Application.ProductVersion & " Feedback and Bug Reports"
 		Process.Start(strlink)
 	End Sub
 
-	Private Sub mnuCheckForUpdates_Click(sender As Object, e As EventArgs)
+	Private Sub mnuCheckForUpdates_Click(sender As Object, e As EventArgs) Handles mnuCheckForUpdates.Click, mnuCheckForUpdates1.Click
 		CheckForUpdates()
 	End Sub
 
-	Private Sub UpdateTimer_Tick(sender As Object, e As EventArgs)
+	Private Sub UpdateTimer_Tick(sender As Object, e As EventArgs) Handles UpdateTimer.Tick
 		UpdateTimer.Enabled = False
 		AutoCheckforUpdate()
 	End Sub
 
-    Private Sub Update_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub Update_MouseClick(sender As Object, e As MouseEventArgs) Handles lblUpdate.MouseClick
         ProgressBar1.Visible = True
 		StatusLabel.Text = "Downloading Update..."
 
@@ -355,11 +355,11 @@ Partial Public Class QrzLookupForm
 		Client.DownloadFileAsync(New Uri("https://www.sydaria.com/files/L32LookupsInstall.msi"), AppPath + "\Update\L32LookupsInstall.msi")
 	End Sub
 
-    Private Sub Update_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub Update_MouseEnter(sender As Object, e As EventArgs) Handles lblUpdate.MouseEnter
         lblUpdate.ForeColor = Color.DarkBlue
     End Sub
 
-    Private Sub Update_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub Update_MouseLeave(sender As Object, e As EventArgs) Handles lblUpdate.MouseLeave
         lblUpdate.ForeColor = Color.Red
     End Sub
 
@@ -453,20 +453,20 @@ Partial Public Class QrzLookupForm
 
 	Private _stopwatch As New Stopwatch
 
-    Private Sub mnuResetXMLSessionKey_Click(sender As Object, e As EventArgs)
+    Private Sub mnuResetXMLSessionKey_Click(sender As Object, e As EventArgs) Handles mnuResetXMLSessionKey.Click
         Dim regKey As String = "XMLSessionKey"
         Dim newValue As String = ""
         SaveSettings(regKey, newValue)
         QRZ.doLogin()
     End Sub
 
-    Private Sub Webbrowser_NavigationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2NavigationCompletedEventArgs)
+    Private Sub Webbrowser_NavigationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2NavigationCompletedEventArgs) Handles Webbrowser.NavigationCompleted
         If Debugging Then DebugLog("Webbrowser_Documentcomplete Total Time -> ", "T elapsed time= " & _stopwatch.ElapsedMilliseconds & "ms")
         GetDocumenttext()
     End Sub
 	Private CoreLoaded As Boolean = False
 
-    Private Sub Webbrowser_CoreWebView2InitializationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2InitializationCompletedEventArgs)
+    Private Sub Webbrowser_CoreWebView2InitializationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2InitializationCompletedEventArgs) Handles Webbrowser.CoreWebView2InitializationCompleted
 		' Nothing in this form sets this back to False.
 		CoreLoaded = True
 		DebugLog("CoreWebview Initialize Complete", CStr(CoreLoaded))
@@ -527,7 +527,7 @@ Partial Public Class QrzLookupForm
         End If
 
     End Sub
-	Private Sub mnuMapType_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub mnuMapType_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMapTypeNormal.Click, mnuMapTypeSatellite.Click
 		Dim tsmi As ToolStripMenuItem
 		Dim mapProviderType As Integer
 		Dim regKey As String
@@ -556,11 +556,11 @@ Partial Public Class QrzLookupForm
 		End Try
 	End Sub
 
-	Private Sub Button2_Click(sender As Object, e As EventArgs)
+	Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 		BioBrowser.GoBack()
 	End Sub
 
-	Private Sub btnCall_Click(sender As Object, e As EventArgs)
+	Private Sub btnCall_Click(sender As Object, e As EventArgs) Handles btnCall.Click
 
 		If IsValidCall(lblCallsign.Text) = False Then Exit Sub
 
@@ -591,7 +591,7 @@ Partial Public Class QrzLookupForm
 
 	End Sub
 
-	Private Sub Timer_Renamed_Tick(sender As Object, e As EventArgs)
+	Private Sub Timer_Renamed_Tick(sender As Object, e As EventArgs) Handles Timer_Renamed.Tick
 		Dim hWnd As Int32
 		' While the interval equals isLogger32There, each tick polls for the Logger32 window. Once
 		' the window is found, the timer stops and a connect request goes out with wParam 1 and
@@ -642,7 +642,7 @@ Partial Public Class QrzLookupForm
 	End Sub
 
 
-	Private Sub lblCallsign_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs)
+	Private Sub lblCallsign_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles lblCallsign.PreviewKeyDown
 		If e.KeyCode = Keys.Tab OrElse e.KeyCode = Keys.Enter Then
 			' IsInputKey keeps Tab and Enter at the control instead of moving focus, and either
 			' key starts the lookup.
@@ -650,6 +650,156 @@ Partial Public Class QrzLookupForm
 			btnCall_Click(Me, New EventArgs())
 		End If
 
+	End Sub
+
+	Private Sub QrzLookupForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+		AppPath = Application.StartupPath
+		iniFileName = AppPath & "\L32Lookups.ini"
+		DebugLogFilename = AppPath & "\L32LookupsDebugLog.txt"
+		Debugging = CBool(GetSettings("Debug", "False"))
+		mnuDebugOn.Checked = Debugging
+		mnuDebugOn1.Checked = Debugging
+		mnuDebugOff.Checked = Not Debugging
+		mnuDebugOff1.Checked = Not Debugging
+		CheckforWebview2()
+		StartPosition = FormStartPosition.Manual
+		Top = CInt(GetSettings("HTTPTop", "10"))
+		Left = CInt(GetSettings("HTTPLeft", "10"))
+		Height = CInt(GetSettings("HTTPHeight", "430"))
+		Width = CInt(GetSettings("HTTPWidth", "700"))
+		WindowState = CType(CInt(GetSettings("HTTPWindowState", "0")), FormWindowState)
+		initialize()
+		Webbrowser.EnsureCoreWebView2Async()
+		BioBrowser.EnsureCoreWebView2Async()
+		lblUpdate.Visible = GetSettings("UpdateAvailable", "False") = "True"
+		' Logger32 link: poll every 2 s while it is absent, try the next message 1 s after a rejection
+		isLogger32There = 2000
+		rejectRetry = 1000
+		L32Msg = RegisterWindowMessage("Logger32 1")
+		GhW = Handle.ToInt32()
+		LocalLookup = True
+		connectToLogger32()
+	End Sub
+
+	Private Sub QrzLookupForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+		SaveWindowPosition()
+	End Sub
+
+	''' <summary>
+	''' Keeps the browser (web-page mode) or the tab pages (XML modes) filling the window.
+	''' </summary>
+	Public Sub wndQRZLookup_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+		If LookupNum = 0 Then
+			Webbrowser.Width = Width - 20
+			Webbrowser.Height = Height - (ToolStrip1.Top + ToolStrip1.Height + 41)
+		Else
+			InfoPages.Width = Width - 13
+			InfoPages.Height = Height - (ToolStrip2.Top + ToolStrip2.Height + 2 + LookupFrame.Height + 48)
+		End If
+	End Sub
+
+	''' <summary>
+	''' Looks the call up with the chosen service, after putting back any Bio, Image or Map tab that
+	''' an earlier lookup removed.
+	''' </summary>
+	Public Sub WebLookup(ByVal CallSign As String)
+		Dim pages() As TabPage = {InfoPage, BioPage, ImagePage, MapPage}
+		For i As Integer = 1 To pages.Length - 1
+			If Not InfoPages.TabPages.Contains(pages(i)) Then InfoPages.TabPages.Insert(i, pages(i))
+		Next
+		_stopwatch.Restart()
+		Select Case LookupNum
+			Case 0
+				txtURL.Text = Replace(QRZHTTPBaseCallsignURL, "xxxxx", CallSign)
+				Webbrowser.CoreWebView2.Navigate(txtURL.Text)
+			Case 1
+				QRZ.getCallsign(CallSign)
+			Case 3
+				HamQTH.getCallsign(CallSign)
+		End Select
+	End Sub
+
+	''' <summary>
+	''' While a lookup waits, takes the loaded page's HTML, turns it into the record and sends it.
+	''' </summary>
+	Private Async Sub GetDocumenttext()
+		Try
+			If LookupCall = "" Then Exit Sub
+			Dim json As String = Await Webbrowser.CoreWebView2.ExecuteScriptAsync("document.documentElement.outerHTML")
+			If json.StartsWith("""") Then WebSource.Text = System.Text.RegularExpressions.Regex.Unescape(json.Substring(1, json.Length - 2))
+			QRZ.ProcessHTTPString(WebSource.Text)
+			SendtoLogger32()
+		Catch ex As Exception
+			HandleError(ex)
+		End Try
+	End Sub
+
+	''' <summary>
+	''' Logger32's answer to the connect request: wParam 1 accepts (lParam is its call box), 0 rejects.
+	''' </summary>
+	Protected Overrides Sub WndProc(ByRef m As Message)
+		If L32Msg <> 0 AndAlso m.Msg = L32Msg AndAlso m.WParam.ToInt32() = 1 Then
+			Logger32TextBoxhWnd = m.LParam.ToInt32()
+			LoggerLookup = True
+			LocalLookup = False
+		ElseIf L32Msg <> 0 AndAlso m.Msg = L32Msg AndAlso m.WParam.ToInt32() = 0 Then
+			Timer_Renamed.Interval = rejectRetry
+			Timer_Renamed.Enabled = True
+		Else
+			MyBase.WndProc(m)
+		End If
+	End Sub
+
+	''' <summary>
+	''' Logger32 asks for a lookup by writing the call into this hidden box.
+	''' </summary>
+	Private Sub TextBox_TextChanged(sender As Object, e As EventArgs) Handles TextBox.TextChanged
+		Dim CallSign As String = Trim(TextBox.Text)
+		If Not IsValidCall(CallSign) Then Exit Sub
+		LookupCall = CallSign
+		lblCallsign.Text = CallSign
+		StopL32Send = False
+		WebLookup(CallSign)
+	End Sub
+
+	Private Sub Back_Click(sender As Object, e As EventArgs) Handles Back.Click
+		Webbrowser.GoBack()
+	End Sub
+
+	Private Sub Forward_Click(sender As Object, e As EventArgs) Handles Forward.Click
+		Webbrowser.GoForward()
+	End Sub
+
+	Private Sub RefreshPage_Click(sender As Object, e As EventArgs) Handles RefreshPage.Click
+		Webbrowser.Reload()
+	End Sub
+
+	Private Sub Stopbtn_Click(sender As Object, e As EventArgs) Handles Stopbtn.Click
+		Webbrowser.Stop()
+	End Sub
+
+	Private Sub Home_Click(sender As Object, e As EventArgs) Handles Home.Click
+		Webbrowser.CoreWebView2.Navigate(New Uri(QRZHTTPBaseCallsignURL).GetLeftPart(UriPartial.Authority))
+	End Sub
+
+	Private Sub Go_Click(sender As Object, e As EventArgs) Handles Go.Click
+		Webbrowser.CoreWebView2.Navigate(txtURL.Text)
+	End Sub
+
+	Private Sub txtURL_KeyDown(sender As Object, e As KeyEventArgs) Handles txtURL.KeyDown
+		If e.KeyCode = Keys.Enter Then Go_Click(sender, e)
+	End Sub
+
+	Private Sub mnuOpenSetup_Click(sender As Object, e As EventArgs) Handles mnuOpenSetup.Click, mnuOpenSetup1.Click
+		Setup.ShowDialog()
+		If SetupSaved Then
+			SetupSaved = False
+			initialize()
+		End If
+	End Sub
+
+	Private Sub mnuVersion_Click(sender As Object, e As EventArgs) Handles mnuVersion.Click, mnuVersion1.Click
+		MsgBox("Version " & Application.ProductVersion, MsgBoxStyle.Information, "About")
 	End Sub
 
 End Class
