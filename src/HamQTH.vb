@@ -193,6 +193,8 @@ Friend Module HamQTH
             ElseIf family = "" Then
                 AppendField(QRZField(dr, "nick"))
             End If
+        Else
+            AppendField(family)
         End If
         AppendField(named)
         AppendField(QRZField(dr, "adr_street1"))
@@ -208,7 +210,7 @@ Friend Module HamQTH
         AppendField(QRZField(dr, "longitude"))
         AppendField(QRZField(dr, "email"))
         AppendField(QRZField(dr, "web"))
-        AppendField(QRZField(dr, "qslmgr"))
+        AppendField(QRZField(dr, "qsl_via"))
         AppendField("")      ' DX
         AppendField(QRZField(dr, "iota"))
         fname = QRZField(dr, "qsl")

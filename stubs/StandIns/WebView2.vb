@@ -51,8 +51,9 @@ Namespace Microsoft.Web.WebView2.Core
         End Property
 
         Public Sub Navigate(uri As String)
-            Dim target As New Uri(uri.Replace("\", "/"), UriKind.RelativeOrAbsolute)
-            If Not target.IsAbsoluteUri Then target = New Uri("http://" & uri)
+            Dim target As Uri = Nothing
+            If Not System.Uri.TryCreate(uri.Replace("\", "/"), UriKind.Absolute, target) AndAlso
+               Not System.Uri.TryCreate("http://" & uri, UriKind.Absolute, target) Then target = New Uri("about:invalid")
             _history.RemoveRange(_index + 1, _history.Count - _index - 1)
             _history.Add(target)
             _index = _history.Count - 1
@@ -105,6 +106,7 @@ Namespace Microsoft.Web.WebView2.Core
             Try
                 If uri.Scheme = "about" Then
                     Html = ""
+                    ok = uri.AbsolutePath <> "invalid"
                 ElseIf uri.IsFile Then
                     Html = IO.File.ReadAllText(uri.LocalPath)
                 Else
