@@ -662,6 +662,8 @@ Partial Public Class QrzLookupForm
 		mnuDebugOff.Checked = Not Debugging
 		mnuDebugOff1.Checked = Not Debugging
 		CheckforWebview2()
+		' Mono sizes a toolbar text box by its text alone; this keeps the address box its designed width
+		txtURL.TextBox.MinimumSize = txtURL.Size
 		StartPosition = FormStartPosition.Manual
 		Top = CInt(GetSettings("HTTPTop", "10"))
 		Left = CInt(GetSettings("HTTPLeft", "10"))
