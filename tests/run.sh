@@ -13,14 +13,14 @@ trap 'kill $(jobs -p) 2>/dev/null; rm -rf "$L32_RUN"' EXIT
 cd tests/bin/Debug/net48
 set +e
 timeout 900 xvfb-run -a -s "-screen 0 1280x900x24" mono xunit.console.exe L32Lookups.Tests.dll -noappdomain -xml "$L32_RUN/results.xml" 2> "$L32_RUN/stderr.txt"
-status=$?
-[ $status -eq 0 ] || cat "$L32_RUN/stderr.txt"
-python3 - "$L32_RUN/results.xml" <<'PY'
+# Mono may throw in finalizers while the runner exits, so the results file, not the exit code, decides.
+python3 - "$L32_RUN/results.xml" <<'PY' || { cat "$L32_RUN/stderr.txt"; exit 1; }
 import sys, xml.etree.ElementTree as ET
 try:
     a = ET.parse(sys.argv[1]).getroot().find("assembly")
-    print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed")
+    passed, failed = int(a.get("passed")), int(a.get("failed")) + int(a.get("errors", 0))
 except Exception:
-    print("0 passed, 1 failed")
+    passed, failed = 0, 1
+print(f"{passed} passed, {failed} failed")
+sys.exit(1 if failed or not passed else 0)
 PY
-exit $status
