@@ -740,16 +740,18 @@ Partial Public Class QrzLookupForm
 	''' Logger32's answer to the connect request: wParam 1 accepts (lParam is its call box), 0 rejects.
 	''' </summary>
 	Protected Overrides Sub WndProc(ByRef m As Message)
-		If L32Msg <> 0 AndAlso m.Msg = L32Msg AndAlso m.WParam.ToInt32() = 1 Then
-			Logger32TextBoxhWnd = m.LParam.ToInt32()
-			LoggerLookup = True
-			LocalLookup = False
-		ElseIf L32Msg <> 0 AndAlso m.Msg = L32Msg AndAlso m.WParam.ToInt32() = 0 Then
-			Timer_Renamed.Interval = rejectRetry
-			Timer_Renamed.Enabled = True
-		Else
-			MyBase.WndProc(m)
-		End If
+		Dim answer As Integer = If(L32Msg <> 0 AndAlso m.Msg = L32Msg, m.WParam.ToInt32(), -1)
+		Select Case answer
+			Case 1
+				Logger32TextBoxhWnd = m.LParam.ToInt32()
+				LoggerLookup = True
+				LocalLookup = False
+			Case 0
+				Timer_Renamed.Interval = rejectRetry
+				Timer_Renamed.Enabled = True
+			Case Else
+				MyBase.WndProc(m)
+		End Select
 	End Sub
 
 	''' <summary>
