@@ -100,10 +100,6 @@ Public Module Harness
         Form.btnCall.PerformClick()
     End Sub
 
-    Public Function Field(name As String) As Object
-        Return GetType(QrzLookupForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form)
-    End Function
-
     Public Sub SetField(name As String, value As Object)
         GetType(QrzLookupForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Form, value)
     End Sub
