@@ -688,13 +688,17 @@ Partial Public Class QrzLookupForm
 	End Sub
 
 	''' <summary>
-	''' Keeps the browser (web-page mode) or the tab pages (XML modes) filling the window.
+	''' Keeps the layout's toolbar at the top, where initialize places it (its anchor would move it
+	''' by half of each change of height), and the browser (web-page mode) or the tab pages (XML
+	''' modes) filling the window.
 	''' </summary>
 	Public Sub wndQRZLookup_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 		If LookupNum = 0 Then
+			ToolStrip1.Top = 0
 			Webbrowser.Width = Width - 20
 			Webbrowser.Height = Height - (ToolStrip1.Top + ToolStrip1.Height + 41)
 		Else
+			ToolStrip2.Top = 0
 			InfoPages.Width = Width - 13
 			InfoPages.Height = Height - (ToolStrip2.Top + ToolStrip2.Height + 2 + LookupFrame.Height + 48)
 		End If

@@ -20,10 +20,16 @@ Public Class StartTests
     <Fact>
     Public Sub ClosingSavesThePositionThatTheNextStartPutsBack()
         OnUi(Sub()
+                 UseService(1)
+                 Form.InfoPages.SelectedTab = Form.BioPage
+                 Form.InfoPages.SelectedTab = Form.InfoPage
+                 Assert.Equal(0, Form.ToolStrip2.Top)
+                 Form.Height = 600
                  Form.Location = New Point(123, 87)
                  Form.Close()
                  Form.Show()
                  Assert.Equal(New Point(123, 87), Form.Location)
+                 Assert.Equal(0, Form.ToolStrip2.Top)
                  Assert.False(Global.L32Lookups.My.MyProject.Forms.Setup.Visible)
              End Sub)
     End Sub
