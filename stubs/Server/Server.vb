@@ -4,7 +4,7 @@
 ' server on 127.0.0.1 that also acts as the HTTP proxy (http_proxy=http://127.0.0.1:PORT), so the
 ' program's URLs stay as they are; it answers by host and path from the data files in its data
 ' folder: users.txt, stations.txt and LookupsVer.txt. Sessions issued at login expire after
-' STANDIN_SESSION_SECONDS (default 3600).
+' STANDIN_SESSION_SECONDS (default 3600) and are valid only with the service that issued them.
 ' Usage: Server.exe PORT DATAFOLDER
 Imports System.IO
 Imports System.Net
@@ -93,7 +93,7 @@ Module Server
                 type = "text/xml"
                 text = HamQthXml(q)
             Case host = "www.hamqth.com" AndAlso page = "/xml_bio.php"
-                text = If(SessionError(q("id")) = "", BioPage(q("callsign").ToUpperInvariant()), "Session does not exist or expired")
+                text = If(SessionError("hamqth", q("id")) = "", BioPage(q("callsign").ToUpperInvariant()), "Session does not exist or expired")
             Case host = "www.lookups-updates.example" AndAlso page = "/files/lookupsver.txt"
                 type = "text/plain"
                 text = File.ReadAllText(Path.Combine(DataFolder, "LookupsVer.txt")).Trim()
@@ -144,21 +144,21 @@ Module Server
 
     ' ---- sessions ----
 
-    Private Function NewSession(user As String, password As String) As String
+    Private Function NewSession(service As String, user As String, password As String) As String
         Dim known As String = Nothing
         If Not Users().TryGetValue(If(user, ""), known) OrElse known <> password Then Return Nothing
         Dim key = Guid.NewGuid().ToString("N")
         SyncLock Sessions
-            Sessions(key) = Date.UtcNow + SessionLife
+            Sessions(service & ":" & key) = Date.UtcNow + SessionLife
         End SyncLock
         Return key
     End Function
 
-    ''' <summary>"" for a live session, else "invalid" or "expired".</summary>
-    Private Function SessionError(key As String) As String
+    ''' <summary>"" for a live session of this service, else "invalid" or "expired".</summary>
+    Private Function SessionError(service As String, key As String) As String
         Dim expires As Date
         SyncLock Sessions
-            If key Is Nothing OrElse Not Sessions.TryGetValue(key, expires) Then Return "invalid"
+            If key Is Nothing OrElse Not Sessions.TryGetValue(service & ":" & key, expires) Then Return "invalid"
         End SyncLock
         Return If(expires > Date.UtcNow, "", "expired")
     End Function
@@ -177,12 +177,12 @@ Module Server
         Dim session As String
         Dim record As String = ""
         If q.ContainsKey("username") Then
-            Dim key = NewSession(q("username"), If(q.ContainsKey("password"), q("password"), ""))
+            Dim key = NewSession("qrz", q("username"), If(q.ContainsKey("password"), q("password"), ""))
             session = If(key Is Nothing, Xml("Error", "Username/password incorrect"),
                          Xml("Key", key) & Xml("Count", "0") & Xml("SubExp", "non-subscriber") & Xml("Message", "Stand-in service: data is for testing"))
         Else
             Dim key = If(q.ContainsKey("s"), q("s"), "")
-            Select Case SessionError(key)
+            Select Case SessionError("qrz", key)
                 Case "invalid"
                     session = Xml("Error", "Invalid session key")
                 Case "expired"
@@ -256,9 +256,9 @@ Module Server
     Private Function HamQthXml(q As Dictionary(Of String, String)) As String
         Dim inner As String
         If q.ContainsKey("u") Then
-            Dim key = NewSession(q("u"), If(q.ContainsKey("p"), q("p"), ""))
+            Dim key = NewSession("hamqth", q("u"), If(q.ContainsKey("p"), q("p"), ""))
             inner = "<session>" & If(key Is Nothing, Xml("error", "Wrong user name or password"), Xml("session_id", key)) & "</session>"
-        ElseIf SessionError(If(q.ContainsKey("id"), q("id"), "")) <> "" Then
+        ElseIf SessionError("hamqth", If(q.ContainsKey("id"), q("id"), "")) <> "" Then
             inner = "<session>" & Xml("error", "Session does not exist or expired") & "</session>"
         Else
             Dim st = Station(If(q.ContainsKey("callsign"), q("callsign"), ""))
