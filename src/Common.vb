@@ -370,7 +370,7 @@ Startover:
 
                 QrzLookupForm.InfoPages.Top = QrzLookupForm.ToolStrip2.Top + QrzLookupForm.ToolStrip2.Height + 2 + QrzLookupForm.LookupFrame.Height + 10
                 QrzLookupForm.InfoPages.Width = QrzLookupForm.Width - 3
-                QrzLookupForm.InfoPages.Height = QrzLookupForm.Height - QrzLookupForm.ToolStrip2.Top + QrzLookupForm.ToolStrip2.Height + 2 + QrzLookupForm.LookupFrame.Height + 10
+                QrzLookupForm.InfoPages.Height = QrzLookupForm.Height - (QrzLookupForm.ToolStrip2.Top + QrzLookupForm.ToolStrip2.Height + 2 + QrzLookupForm.LookupFrame.Height + 10)
                 QrzLookupForm.Height = 420
                 QrzLookupForm.Width = 675
 
@@ -419,7 +419,7 @@ Startover:
                 ErrorLogFilewriter.Close()
             End If
         Catch
-            Common.ErrorLog("Error - ErrorLog", Err.Description)
+            MsgBox("Error Writing Log File. " & Err.Description)
         End Try
     End Sub
 
@@ -554,7 +554,7 @@ Startover:
             fileName = "http://www.lookups-updates.example/files/LookupsVer.txt"
 
             VERSIONFILE = Application.ProductVersion.ToString
-            Ver = Trim(Replace(VERSIONFILE, ".", ""))
+            Ver = Split(VERSIONFILE, "+")(0) ' build metadata after "+" does not count
 
             Using wClient As New WebClient
                 Try
@@ -571,9 +571,9 @@ Startover:
                 lookupsVer = htmlCodeStr
             End Using
 
-            lookupsVer = Trim(Replace(lookupsVer, ".", ""))
+            lookupsVer = Trim(lookupsVer)
 
-            If lookupsVer <= Ver Or IsNumeric(lookupsVer) = False Then
+            If Not Version.TryParse(lookupsVer, Nothing) OrElse New Version(lookupsVer) <= New Version(Ver) Then
                 QrzLookupForm.StatusLabel.Text = "No New Updates available."
                 UpDateAvailableChecked = "UpdateAvailable"
                 Common.SaveSettings(UpDateAvailableChecked, False)
@@ -613,7 +613,7 @@ Startover:
 
         fileName = tmp1
         VERSIONFILE = Application.ProductVersion.ToString
-        Ver = Trim(Replace(VERSIONFILE, ".", ""))
+        Ver = Split(VERSIONFILE, "+")(0) ' build metadata after "+" does not count
 
         Using wClient As New WebClient
             Try
@@ -629,8 +629,8 @@ Startover:
             lookupsVer = htmlCodeStr
         End Using
 
-        lookupsVer = Trim(Replace(lookupsVer, ".", ""))
-        If lookupsVer <= Ver Or IsNumeric(lookupsVer) = False Then
+        lookupsVer = Trim(lookupsVer)
+        If Not Version.TryParse(lookupsVer, Nothing) OrElse New Version(lookupsVer) <= New Version(Ver) Then
             QrzLookupForm.StatusLabel.Text = "No New Updates available."
             tmp1 = "UpdateAvailable"
             Common.SaveSettings(tmp1, False)
@@ -671,7 +671,7 @@ Startover:
                             "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\Logger32.exe", "",
                             "Key does not exist"))
         L32Folder = File_ParsePath(Path)
-        If L32Folder = "Key does not exist" Then
+        If Path = "Key does not exist" Then
             L32Folder = "Not Set"
         End If
 
@@ -753,7 +753,7 @@ SetonTopError:
         trimmed = Trim(aString)
         prefix = AllButLastToken(aString, delim)
         If Len(prefix) > 0 Then
-            LastToken = Trim(Mid(trimmed, Len(prefix)))
+            LastToken = Trim(Mid(trimmed, Len(prefix) + 1))
         Else
             LastToken = trimmed
         End If

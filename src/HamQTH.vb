@@ -299,10 +299,11 @@ Friend Module HamQTH
         Dim b As Bitmap
         Try
             url = Trim(url)
-            Dim wc As New WebClient
-            Dim memoryStream As New MemoryStream(wc.DownloadData(url))
+            Using wc As New WebClient
+                Dim memoryStream As New MemoryStream(wc.DownloadData(url))
 
-            Return Image.FromStream(memoryStream)
+                Return Image.FromStream(memoryStream)
+            End Using
 
         Catch ex As Exception
             MessageBox.Show("Error downloading picture " & url &
@@ -352,7 +353,7 @@ Friend Module HamQTH
     Public Sub HamQTHdoLogin()
         Dim url As String = HamQTHBaseLoginURL
         url = Replace(url, "xxxxx", Username)
-        url = Replace(url, "yyyyy", Password)
+        url = Replace(url, "yyyyy", WebUtility.UrlEncode(Password))
         ' The URL is rebuilt with the password masked, so the real login URL is never logged.
         If Debugging Then DebugLog("DoLogin URL  -> ", Replace(Replace(HamQTHBaseLoginURL, "xxxxx", Username), "yyyyy", "*****") & "     IsOnline= " & Str(isOnline))
         callQRZ(url)

@@ -84,6 +84,7 @@ Module QRZ
             PostData &= line
             line = rs.ReadLine()
         End While
+        rs.Close()
 
 
     End Function
@@ -251,7 +252,7 @@ Module QRZ
 
             theFirstName = StrConv(Trim(Left(thename, lastline)), VbStrConv.Uppercase)
 
-            Dim nametemp As String = Trim(Replace(thename, theFirstName, ""))
+            Dim nametemp As String = Trim(Replace(thename, theFirstName, "", 1, 1))
 
             lastline = InStr(nametemp, " ")
 
@@ -799,7 +800,7 @@ Module QRZ
         AppendField("")
         AppendField(QRZField(rowCS, "iota"))
 
-        ' "1" maps to Y and "0" to N. Any other value blanks the label.
+        ' "1" maps to Y and "0" to N. Any other value blanks the label and leaves the field empty.
         tempstr = QRZField(rowCS, "mqsl")
         If tempstr <> "1" And tempstr <> "0" Then
             tmqsl = ""
@@ -810,8 +811,8 @@ Module QRZ
             If tempstr = "0" Then
                 tmqsl = "N"
             End If
-            AppendField(tmqsl)
         End If
+        AppendField(tmqsl)
         QrzLookupForm.MqslLabel.Text = tmqsl
 
         tempstr = QRZField(rowCS, "lotw")
@@ -824,8 +825,8 @@ Module QRZ
             If tempstr = "0" Then
                 tmqsl = "N"
             End If
-            AppendField(tmqsl)
         End If
+        AppendField(tmqsl)
         QrzLookupForm.Llotw.Text = tmqsl
 
         tempstr = QRZField(rowCS, "eqsl")
@@ -838,8 +839,8 @@ Module QRZ
             If tempstr = "0" Then
                 tmqsl = "N"
             End If
-            AppendField(tmqsl)
         End If
+        AppendField(tmqsl)
         QrzLookupForm.EqslLabel.Text = tmqsl
 
         ' The record is sent before the window labels are filled.
@@ -912,9 +913,11 @@ Module QRZ
         Try
             url = Trim(url)
 
-            Dim wc As New WebClient
             Dim MyStream As MemoryStream
-            Dim bytes As Byte() = wc.DownloadData(url)
+            Dim bytes As Byte()
+            Using wc As New WebClient
+                bytes = wc.DownloadData(url)
+            End Using
             ' The MemoryStream stays open because an Image made by Image.FromStream needs its
             ' stream for as long as the image is used.
             MyStream = New MemoryStream(bytes)

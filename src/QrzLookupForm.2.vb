@@ -154,10 +154,10 @@ Partial Public Class QrzLookupForm
 	Dim LoggerLookup As Boolean = False
 
 	''' <summary>
-	''' Replaces each character whose Asc code appears in the list below with a plain letter and
-	''' keeps every other character. Asc reads codes through the system ANSI code page, so that page
-	''' decides which characters match. Empty input returns "". The length is held in a Short, so
-	''' input longer than 32,767 characters throws OverflowException.
+	''' Replaces each character whose code in the OEM code page 437, the page the list below is
+	''' written in, appears in the list with a plain letter and keeps every other character. Empty
+	''' input returns "". The length is held in a Short, so input longer than 32,767 characters
+	''' throws OverflowException.
 	''' </summary>
 	Private Function ClearHighbitAscii(Astr As String) As String
 		Dim I As Short = 0
@@ -166,7 +166,7 @@ Partial Public Class QrzLookupForm
 		Dim strLen As Short = Len(Astr)
 		For I = 1 To strLen
 			tmpstr = Mid(Astr, I, 1)
-			Select Case Asc(tmpstr)
+			Select Case System.Text.Encoding.GetEncoding(437).GetBytes(tmpstr)(0)
 				Case 128 : tmpstr = "C" ' \U00C71
 				Case 129 : tmpstr = "u" ' \U00FC
 				Case 150 : tmpstr = "u" ' \U00FB
@@ -188,7 +188,7 @@ Partial Public Class QrzLookupForm
 				Case 161 : tmpstr = "i"
 				Case 142 : tmpstr = "A" ' \U00C4
 				Case 143 : tmpstr = "A" ' \U00C5
-				Case 144 : tmpstr = "U" ' \U00c9
+				Case 144 : tmpstr = "E" ' \U00c9
 				Case 147 : tmpstr = "o" ' \U00F4
 				Case 148 : tmpstr = "o" ' \U00F6
 				Case 149 : tmpstr = "o" ' \U00F2

@@ -15,6 +15,7 @@ Public Module Harness
     Private Started As Boolean
     Public FirstStartLookupNum As Integer
     Public FirstStartOnline As Boolean
+    Public ReadOnly MessageBoxesClosed As New List(Of String)
 
     Public ReadOnly Property Form As QrzLookupForm
         Get
@@ -67,10 +68,23 @@ Public Module Harness
         If Started Then Return
         Started = True
         File.Delete(Path.Combine(Application.StartupPath, "L32Lookups.ini"))
+        CloseMessageBoxes()
         AnswerSetup(1, "demo", "demo123")
         Form.Show()
         FirstStartLookupNum = LookupNum
         FirstStartOnline = isOnline
+    End Sub
+
+    ''' <summary>Closes each message box the program shows, as a user would, noting its caption.</summary>
+    Private Sub CloseMessageBoxes()
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each box In Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                       MessageBoxesClosed.Add(box.Text)
+                                       box.Close()
+                                   Next
+                               End Sub
+        timer.Start()
     End Sub
 
     ''' <summary>Answers the Setup dialog that the next step opens, as a user would, and saves.</summary>

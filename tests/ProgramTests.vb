@@ -167,7 +167,8 @@ Public Class HamQthTests
     <Fact>
     Public Sub LookupFillsTheWindowAndTheRecordAfterLoggingInAgain()
         OnUi(Sub()
-                 UseService(2)
+                 AnswerSetup(2, "ve3qqq", "p&ss+word")
+                 Form.mnuOpenSetup1.PerformClick()
                  xmlSession = "expired"
                  File.Delete(LookupDat)
                  Form.TextBox.Text = "K2ABC"
@@ -196,9 +197,11 @@ Public Class Logger32Tests
                  Assert.False(File.Exists(LookupDat))
                  Form.TextBox.Text = "G4XYZ"
                  Assert.StartsWith("G4XYZ|Alan|Turner|12 High Street|Cambridge|", File.ReadAllText(LookupDat))
-                 LogRecord = "EA1ABC|J" & ChrW(129) & "rgen|Mu" & ChrW(164) & "oz"
+                 Form.TextBox.Text = "VE3QQQ"
+                 Assert.Equal("VE3QQQ|Marie|Tremblay|44 Rue Principale|Ottawa ON|||Canada|Basic|||FN25dk|||ve3qqq@example.org|||||N||N", File.ReadAllText(LookupDat))
+                 LogRecord = "EA1ABC|Jürgen|Muñoz|QSL – 5 €"
                  Form.SendtoLogger32()
-                 Assert.Equal("EA1ABC|Jurgen|Munoz", File.ReadAllText(LookupDat))
+                 Assert.Equal("EA1ABC|Jurgen|Munoz|QSL – 5 €", File.ReadAllText(LookupDat))
                  Form.TextBox.Text = ""
              End Sub)
     End Sub
@@ -261,6 +264,14 @@ Public Class MenuTests
                  Assert.False(Debugging)
                  Assert.Contains("Debug=False", IniText)
                  Assert.Contains("Debugging= --> = False", File.ReadAllText(DebugLogFilename))
+                 File.AppendAllText(ErrorLogFilename, "")
+                 Using debugLogInUse As New FileStream(DebugLogFilename, FileMode.Open, FileAccess.ReadWrite, FileShare.None),
+                       errorLogInUse As New FileStream(ErrorLogFilename, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                     Dim shown = MessageBoxesClosed.Count
+                     Form.mnuDebugOn.PerformClick()
+                     Assert.Equal(shown + 1, MessageBoxesClosed.Count)
+                 End Using
+                 Form.mnuDebugOff.PerformClick()
              End Sub)
     End Sub
 
