@@ -542,6 +542,7 @@ Startover:
         Dim LastUpDateCheck As Date
         Dim Ver As String
         Dim lookupsVer As String
+        Dim remoteVer As Version = Nothing
 
         Tmp = "LastUpdateCheck"
         UpDateAvailableChecked = "01/04/2009"
@@ -573,7 +574,7 @@ Startover:
 
             lookupsVer = Trim(lookupsVer)
 
-            If Not Version.TryParse(lookupsVer, Nothing) OrElse New Version(lookupsVer) <= New Version(Ver) Then
+            If Not Version.TryParse(lookupsVer, remoteVer) OrElse remoteVer <= New Version(Ver) Then
                 QrzLookupForm.StatusLabel.Text = "No New Updates available."
                 UpDateAvailableChecked = "UpdateAvailable"
                 Common.SaveSettings(UpDateAvailableChecked, False)
@@ -610,6 +611,7 @@ Startover:
         Dim htmlCodeStr As String = ""
         Dim Ver As String
         Dim lookupsVer As String
+        Dim remoteVer As Version = Nothing
 
         fileName = tmp1
         VERSIONFILE = Application.ProductVersion.ToString
@@ -630,7 +632,7 @@ Startover:
         End Using
 
         lookupsVer = Trim(lookupsVer)
-        If Not Version.TryParse(lookupsVer, Nothing) OrElse New Version(lookupsVer) <= New Version(Ver) Then
+        If Not Version.TryParse(lookupsVer, remoteVer) OrElse remoteVer <= New Version(Ver) Then
             QrzLookupForm.StatusLabel.Text = "No New Updates available."
             tmp1 = "UpdateAvailable"
             Common.SaveSettings(tmp1, False)

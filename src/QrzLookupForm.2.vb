@@ -164,9 +164,10 @@ Partial Public Class QrzLookupForm
 		Dim tmpstr As String = ""
 		Dim tmpstr1 As String = ""
 		Dim strLen As Short = Len(Astr)
+		Dim oem As System.Text.Encoding = System.Text.Encoding.GetEncoding(437)
 		For I = 1 To strLen
 			tmpstr = Mid(Astr, I, 1)
-			Select Case System.Text.Encoding.GetEncoding(437).GetBytes(tmpstr)(0)
+			Select Case oem.GetBytes(tmpstr)(0)
 				Case 128 : tmpstr = "C" ' \U00C71
 				Case 129 : tmpstr = "u" ' \U00FC
 				Case 150 : tmpstr = "u" ' \U00FB
