@@ -8,7 +8,7 @@ Module Common
     Public Password As String
     Public LookupType As String
     Public LogRecord As String
-    Public LogRecord1 As String
+    Public LoggerInput As String
     Public LookupNum As Short
     Public AppPath As String
     Public Debugging As Boolean
@@ -19,9 +19,9 @@ Module Common
     Public Workingtext As String
     Public L32Hwnd As Integer
     Public L32Msg As Integer
-    Public GhW As Integer
+    Public LookupsHwnd As Integer
     Public lpPrevWndProc As Integer
-    Public isLogger32There As Short
+    Public absentRetry As Short
     Public rejectRetry As Short
     Public Logger32TextBoxhWnd As Integer
     Public LookupOutput As System.IO.StreamWriter
@@ -463,7 +463,7 @@ Startover:
     End Function
 
     Public Sub AppendDataField(ByRef FieldName As String, ByRef theData As String)
-        LogRecord1 = LogRecord1 & "<" & FieldName & ":" & Len(theData) & ">" & theData & " "
+        LoggerInput = LoggerInput & "<" & FieldName & ":" & Len(theData) & ">" & theData & " "
     End Sub
 
     Public Sub AppendField(ByVal data As String)
@@ -591,7 +591,7 @@ Startover:
                 If UpDateAvailable = True Then
                     QrzLookupForm.lblUpdate.Visible = True
                     QrzLookupForm.StatusLabel.Text = "New Updates available."
-                    QrzLookupForm.wndQRZLookup_Resize(QrzLookupForm, New EventArgs())
+                    QrzLookupForm.QrzLookupForm_Resize(QrzLookupForm, New EventArgs())
                 Else
                     QrzLookupForm.lblUpdate.Visible = False
                     QrzLookupForm.StatusLabel.Text = "No New Updates available."
@@ -652,7 +652,7 @@ Startover:
             If UpDateAvailable = True Then
                 QrzLookupForm.lblUpdate.Visible = True
                 QrzLookupForm.StatusLabel.Text = "New Updates available."
-                QrzLookupForm.wndQRZLookup_Resize(QrzLookupForm, New EventArgs())
+                QrzLookupForm.QrzLookupForm_Resize(QrzLookupForm, New EventArgs())
             Else
                 QrzLookupForm.lblUpdate.Visible = False
                 QrzLookupForm.StatusLabel.Text = "No New Updates available."
@@ -1047,14 +1047,14 @@ SKIPRULES:
 
             If L32Hwnd = 0 Then
                 ' Logger32 is not running yet
-                .Timer_Renamed.Interval = isLogger32There
+                .ConnectTimer.Interval = absentRetry
 
-                .Timer_Renamed.Enabled = True
+                .ConnectTimer.Enabled = True
             Else
                 ' The Logger32 main window was found
-                ' Send the message to Logger32 with the Lookups window handle in GhW.
-                .Timer_Renamed.Enabled = False
-                PostMessage(L32Hwnd, L32Msg, 1, GhW)
+                ' Send the message to Logger32 with the Lookups window handle in LookupsHwnd.
+                .ConnectTimer.Enabled = False
+                PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
             End If
         End With
     End Sub

@@ -63,8 +63,8 @@ Partial Public Class QrzLookupForm
     Friend WithEvents Button2 As Button
     Friend WithEvents Webbrowser As Microsoft.Web.WebView2.WinForms.WebView2
     Friend WithEvents btnCall As Button
-    Friend WithEvents lblCallsign As TextBox
-    Friend WithEvents Timer_Renamed As Timer
+    Friend WithEvents txtCallsign As TextBox
+    Friend WithEvents ConnectTimer As Timer
     Friend WithEvents TextBox As TextBox
 
     ''' <summary>

@@ -11,7 +11,7 @@ Partial Class QrzLookupForm
         Me.Button1 = New System.Windows.Forms.Button()
         Me.WebSource = New System.Windows.Forms.RichTextBox()
         Me.LookupFrame = New System.Windows.Forms.GroupBox()
-        Me.lblCallsign = New System.Windows.Forms.TextBox()
+        Me.txtCallsign = New System.Windows.Forms.TextBox()
         Me.btnCall = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
@@ -126,7 +126,7 @@ Partial Class QrzLookupForm
         Me.ProgressBar1 = New System.Windows.Forms.ToolStripProgressBar()
         Me.WaitTimer = New System.Windows.Forms.Timer(Me.components)
         Me.Webbrowser = New Microsoft.Web.WebView2.WinForms.WebView2()
-        Me.Timer_Renamed = New System.Windows.Forms.Timer(Me.components)
+        Me.ConnectTimer = New System.Windows.Forms.Timer(Me.components)
         Me.TextBox = New System.Windows.Forms.TextBox()
         Me.LookupFrame.SuspendLayout()
         Me.ToolStrip1.SuspendLayout()
@@ -166,7 +166,7 @@ Partial Class QrzLookupForm
         '
         'LookupFrame
         '
-        Me.LookupFrame.Controls.Add(Me.lblCallsign)
+        Me.LookupFrame.Controls.Add(Me.txtCallsign)
         Me.LookupFrame.Controls.Add(Me.btnCall)
         Me.LookupFrame.Controls.Add(Me.Label1)
         Me.LookupFrame.Location = New System.Drawing.Point(485, 66)
@@ -175,16 +175,16 @@ Partial Class QrzLookupForm
         Me.LookupFrame.TabIndex = 2
         Me.LookupFrame.TabStop = False
         '
-        'lblCallsign
+        'txtCallsign
         '
-        Me.lblCallsign.BackColor = System.Drawing.Color.LightYellow
-        Me.lblCallsign.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCallsign.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
-        Me.lblCallsign.Location = New System.Drawing.Point(86, 10)
-        Me.lblCallsign.Multiline = True
-        Me.lblCallsign.Name = "lblCallsign"
-        Me.lblCallsign.Size = New System.Drawing.Size(111, 20)
-        Me.lblCallsign.TabIndex = 3
+        Me.txtCallsign.BackColor = System.Drawing.Color.LightYellow
+        Me.txtCallsign.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtCallsign.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtCallsign.Location = New System.Drawing.Point(86, 10)
+        Me.txtCallsign.Multiline = True
+        Me.txtCallsign.Name = "txtCallsign"
+        Me.txtCallsign.Size = New System.Drawing.Size(111, 20)
+        Me.txtCallsign.TabIndex = 3
         '
         'btnCall
         '

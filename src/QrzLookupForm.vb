@@ -67,7 +67,7 @@ Partial Public Class QrzLookupForm
 				LookupCall = ""
 				SearchString = ""
 				WebSource.Text = ""
-				lblCallsign.Text = ""
+				txtCallsign.Text = ""
 				txtURL.Text = ""
 				Exit Sub
 			End If
@@ -125,7 +125,7 @@ Partial Public Class QrzLookupForm
 			LookupCall = ""
 			SearchString = ""
 			WebSource.Text = ""
-			lblCallsign.Text = ""
+			txtCallsign.Text = ""
 			txtURL.Text = ""
 			FoundCalldata = False
 			If L32Hwnd > 0 Then AppActivate("Logger32")
@@ -478,21 +478,21 @@ Partial Public Class QrzLookupForm
 		' The process bitness picks which pair of registry checks is used. "0" from both means no
 		' runtime was found.
 		If Environment.Is64BitProcess Then
-            Dim version1 As String = RegistrySettings.Checkfor64bitWebview2_1()
-			Dim version2 As String = RegistrySettings.Checkfor64bitWebview2_2()
+            Dim version1 As String = RegistrySettings.Checkfor64bitWebview2Machine()
+			Dim version2 As String = RegistrySettings.Checkfor64bitWebview2User()
 
             If version1 = "0" And version2 = "0" Then
                 If Debugging Then DebugLog("Webview2 Not Found Trying to Install.", "")
 				Dim MsgResult As MsgBoxResult = MsgBox("Webview2 runtime files are missing from this computer." & vbCrLf & "These files will be installed when you click OK." & vbCrLf & "If they are NOT installed this program will Not run correctly and will exit!" & vbCrLf & vbCrLf & "Once the Runtime installer starts this program will close and need to be reopened after install has completed.", MsgBoxStyle.OkCancel, "Webview2 Run Time Missing")
 				If MsgResult = MsgBoxResult.Ok Then
 					Dim startInfo = New ProcessStartInfo With {.WorkingDirectory = Application.StartupPath, .FileName = "MicrosoftEdgeWebview2Setup.exe"}
-					Dim ghI As Process = Process.Start(startInfo)
+					Dim installer As Process = Process.Start(startInfo)
 					' End stops the program at once without the usual form closing events. If
 					' Process.Start returns Nothing, the program keeps running without the
 					' runtime.
 					Thread.Sleep(400)
 					' End this program because we need to check again to start after runtimes are installed
-					If ghI IsNot Nothing Then
+					If installer IsNot Nothing Then
 						End
 					End If
 				Else
@@ -503,18 +503,18 @@ Partial Public Class QrzLookupForm
                 If Debugging Then DebugLog("Webview2 Already Loaded -->", "")
             End If
         Else
-			Dim versionX As String = RegistrySettings.Checkfor32bitWebview2_1()
-			Dim versionY As String = RegistrySettings.Checkfor32bitWebview2_2()
+			Dim versionX As String = RegistrySettings.Checkfor32bitWebview2Machine()
+			Dim versionY As String = RegistrySettings.Checkfor32bitWebview2User()
 
 			If versionX = "0" And versionY = "0" Then
 				If Debugging Then DebugLog("Webview2 Not Found Trying to Install.", "")
 				Dim MsgResult As MsgBoxResult = MsgBox("Webview2 runtime files are missing from this computer." & vbCrLf & "These files will be installed when you click OK." & vbCrLf & "If they are NOT installed this program will Not run correctly and will exit!" & vbCrLf & vbCrLf & "Once the Runtime installer starts this program will close and need to be reopened after install has completed.", MsgBoxStyle.OkCancel, "Webview2 Run Time Missing")
 				If MsgResult = MsgBoxResult.Ok Then
 					Dim startInfo = New ProcessStartInfo With {.WorkingDirectory = Application.StartupPath, .FileName = "MicrosoftEdgeWebview2Setup.exe"}
-					Dim ghI As Process = Process.Start(startInfo)
+					Dim installer As Process = Process.Start(startInfo)
 					Thread.Sleep(400)
 					' End this program because we need to check again to start after runtimes are installed
-					If ghI IsNot Nothing Then
+					If installer IsNot Nothing Then
 						End
 					End If
 				Else
@@ -563,11 +563,11 @@ Partial Public Class QrzLookupForm
 
 	Private Sub btnCall_Click(sender As Object, e As EventArgs) Handles btnCall.Click
 
-		If IsValidCall(lblCallsign.Text) = False Then Exit Sub
+		If IsValidCall(txtCallsign.Text) = False Then Exit Sub
 
 		' clear the loggerinput from this logger32 lookups instance
-		LogRecord1 = ""
-		LookupCall = lblCallsign.Text
+		LoggerInput = ""
+		LookupCall = txtCallsign.Text
 
 		' LocalLookup is tested first, so it wins when both flags are set. When neither is set,
 		' the click does nothing.
@@ -575,38 +575,38 @@ Partial Public Class QrzLookupForm
 			' HamerLookup
 			Case LocalLookup
 				StopL32Send = True
-				WebLookup(lblCallsign.Text)
+				WebLookup(txtCallsign.Text)
 			' sendbacktologger
 			Case LoggerLookup
 				StopL32Send = False
-				AppendDataField("CALL", lblCallsign.Text)
+				AppendDataField("CALL", txtCallsign.Text)
 				' WM_SETTEXT writes the record straight into the logger's text box: trimmed,
 				' upper-cased, with " <APP_TAB>" appended.
 				SendMessage(CType(Logger32TextBoxhWnd, IntPtr),
 				WM_SETTEXT,
 				0,
-				Trim(UCase(LogRecord1)) & " <APP_TAB>")
+				Trim(UCase(LoggerInput)) & " <APP_TAB>")
 				Exit Sub
 		End Select
 
 
 	End Sub
 
-	Private Sub Timer_Renamed_Tick(sender As Object, e As EventArgs) Handles Timer_Renamed.Tick
+	Private Sub ConnectTimer_Tick(sender As Object, e As EventArgs) Handles ConnectTimer.Tick
 		Dim hWnd As Int32
-		' While the interval equals isLogger32There, each tick polls for the Logger32 window. Once
+		' While the interval equals absentRetry, each tick polls for the Logger32 window. Once
 		' the window is found, the timer stops and a connect request goes out with wParam 1 and
-		' GhW.
-		If Timer_Renamed.Interval = isLogger32There Then
+		' LookupsHwnd.
+		If ConnectTimer.Interval = absentRetry Then
 			hWnd = FindWindow(Nothing, "Logger32")
 			L32Hwnd = hWnd
 
 			If L32Hwnd = 0 Then Exit Sub
 			Me.Text = "Found Logger32"
 
-			Timer_Renamed.Enabled = False
+			ConnectTimer.Enabled = False
 
-			PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, GhW)
+			PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
 
 		Else
 			' Each tick here moves L32Msg one step along "Logger32 1" to "5" and posts again, then
@@ -614,22 +614,22 @@ Partial Public Class QrzLookupForm
 			' is posted.
 			If L32Msg = RegisterWindowMessage("Logger32 1") Then
 				L32Msg = RegisterWindowMessage("Logger32 2")
-				PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, GhW)
+				PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
 			Else
 				If L32Msg = RegisterWindowMessage("Logger32 2") Then
 					L32Msg = RegisterWindowMessage("Logger32 3")
-					PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, GhW)
+					PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
 				Else
 					If L32Msg = RegisterWindowMessage("Logger32 3") Then
 						L32Msg = RegisterWindowMessage("Logger32 4")
-						PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, GhW)
+						PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
 					Else
 						If L32Msg = RegisterWindowMessage("Logger32 4") Then
 							L32Msg = RegisterWindowMessage("Logger32 5")
-							PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, GhW)
+							PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
 						Else
 							If L32Msg = RegisterWindowMessage("Logger32 5") Then
-								Timer_Renamed.Enabled = False
+								ConnectTimer.Enabled = False
 								MsgBox("Unable to connect to Logger32.  I tried 5 different registered messages and all were rejected", , "Too busy")
 								Me.Text = "Connection failed.  Too busy"
 							End If
@@ -638,12 +638,12 @@ Partial Public Class QrzLookupForm
 				End If
 			End If
 
-			Timer_Renamed.Enabled = False
+			ConnectTimer.Enabled = False
 		End If
 	End Sub
 
 
-	Private Sub lblCallsign_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles lblCallsign.PreviewKeyDown
+	Private Sub txtCallsign_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles txtCallsign.PreviewKeyDown
 		If e.KeyCode = Keys.Tab OrElse e.KeyCode = Keys.Enter Then
 			' IsInputKey keeps Tab and Enter at the control instead of moving focus, and either
 			' key starts the lookup.
@@ -676,10 +676,10 @@ Partial Public Class QrzLookupForm
 		BioBrowser.EnsureCoreWebView2Async()
 		lblUpdate.Visible = GetSettings("UpdateAvailable", "False") = "True"
 		' Logger32 link: poll every 2 s while it is absent, try the next message 1 s after a rejection
-		isLogger32There = 2000
+		absentRetry = 2000
 		rejectRetry = 1000
 		L32Msg = RegisterWindowMessage("Logger32 1")
-		GhW = Handle.ToInt32()
+		LookupsHwnd = Handle.ToInt32()
 		LocalLookup = True
 		connectToLogger32()
 	End Sub
@@ -693,7 +693,7 @@ Partial Public Class QrzLookupForm
 	''' by half of each change of height), and the browser (web-page mode) or the tab pages (XML
 	''' modes) filling the window.
 	''' </summary>
-	Public Sub wndQRZLookup_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+	Public Sub QrzLookupForm_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 		If LookupNum = 0 Then
 			ToolStrip1.Top = 0
 			Webbrowser.Width = Width - 20
@@ -752,8 +752,8 @@ Partial Public Class QrzLookupForm
 				LoggerLookup = True
 				LocalLookup = False
 			Case 0
-				Timer_Renamed.Interval = rejectRetry
-				Timer_Renamed.Enabled = True
+				ConnectTimer.Interval = rejectRetry
+				ConnectTimer.Enabled = True
 			Case Else
 				MyBase.WndProc(m)
 		End Select
@@ -766,7 +766,7 @@ Partial Public Class QrzLookupForm
 		Dim CallSign As String = Trim(TextBox.Text)
 		If Not IsValidCall(CallSign) Then Exit Sub
 		LookupCall = CallSign
-		lblCallsign.Text = CallSign
+		txtCallsign.Text = CallSign
 		StopL32Send = False
 		WebLookup(CallSign)
 	End Sub

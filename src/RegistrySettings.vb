@@ -14,19 +14,19 @@ Module RegistrySettings
         Return version
     End Function
 
-    Public Function Checkfor64bitWebview2_1() As String
+    Public Function Checkfor64bitWebview2Machine() As String
         Return ReadVersion("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\" & RuntimeKey)
     End Function
 
-    Public Function Checkfor64bitWebview2_2() As String
+    Public Function Checkfor64bitWebview2User() As String
         Return ReadVersion("HKEY_CURRENT_USER\Software\" & RuntimeKey)
     End Function
 
-    Public Function Checkfor32bitWebview2_1() As String
+    Public Function Checkfor32bitWebview2Machine() As String
         Return ReadVersion("HKEY_LOCAL_MACHINE\SOFTWARE\" & RuntimeKey)
     End Function
 
-    Public Function Checkfor32bitWebview2_2() As String
+    Public Function Checkfor32bitWebview2User() As String
         Return ReadVersion("HKEY_CURRENT_USER\Software\" & RuntimeKey)
     End Function
 

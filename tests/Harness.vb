@@ -110,7 +110,7 @@ Public Module Harness
 
     ''' <summary>Types a call in "Lookup Call" and presses Go.</summary>
     Public Sub LookUp(callsign As String)
-        Form.lblCallsign.Text = callsign
+        Form.txtCallsign.Text = callsign
         Form.btnCall.PerformClick()
     End Sub
 
