@@ -8,10 +8,7 @@ Imports System.Xml
 
 Friend Module HamQTH
 
-    Dim wc As System.Net.WebClient
-    Dim strm As System.IO.Stream
-    Dim strm2 As System.IO.Stream
-    Private QRZData As DataSet = New DataSet("QData")
+    Private HamQTHData As DataSet = New DataSet("QData")
 
 
     ''' <summary>
@@ -24,9 +21,7 @@ Friend Module HamQTH
 
         Using c As New WebClient()
 
-            Dim s As String = c.DownloadString(cURL)
-
-            Return (s)
+            Return c.DownloadString(cURL)
         End Using
     End Function
 
@@ -44,22 +39,19 @@ Friend Module HamQTH
 
     End Function
 
-    Public Sub callQRZ(ByVal url As String)
+    Public Sub callHamQTH(ByVal url As String)
 
-        Dim Tbl As DataTable
         Dim dr As DataRow
-        Dim ver As Double
         Dim xml As String = ""
-        Dim OK As Boolean
         Try
 
             ' Clear removes rows only. Tables inferred from earlier responses stay in the DataSet.
-            QRZData.Clear()
+            HamQTHData.Clear()
             Using client As New WebClient()
                 Using stream As Stream = client.OpenRead(url)
 
-                    QRZData.ReadXml(stream, XmlReadMode.InferSchema)
-                    xml = QRZData.GetXml
+                    HamQTHData.ReadXml(stream, XmlReadMode.InferSchema)
+                    xml = HamQTHData.GetXml
                     If Debugging Then DebugLog("XML Returned -->" & vbCr, xml)
 
                 End Using
@@ -67,25 +59,24 @@ Friend Module HamQTH
 
             ' A missing HamQTH table means the reply was not the expected XML, so nothing below
             ' can be read.
-            If Not QRZData.Tables.Contains("HamQTH") Then
+            If Not HamQTHData.Tables.Contains("HamQTH") Then
                 MessageBox.Show("Error: failed to receive QRZDatabase object",
                                 "XML Server Error")
                 Exit Sub
             End If
 
             ' An empty table throws here. The catch below then shows it as an XML Error.
-            dr = QRZData.Tables("HamQTH").Rows(0)
+            dr = HamQTHData.Tables("HamQTH").Rows(0)
             QrzLookupForm.Lversion.Text = QRZField(dr, "version")
 
             ' Parse for session
             If InStr(xml, "session") > 0 Then
-                OK = True
-                ' OK is always True here, so the first Case whose test is True runs. A reply
-                ' containing both session_id and error takes the session branch.
-                Select Case OK
+                ' The first Case whose test is True runs. A reply containing both session_id and
+                ' error takes the session branch.
+                Select Case True
                     Case InStr(xml, "session_id") > 0
 
-                        dr = QRZData.Tables("session").Rows(0)
+                        dr = HamQTHData.Tables("session").Rows(0)
                         xmlSession = QRZField(dr, "session_id")
                         If Debugging Then DebugLog("XMLSessionFromDownload  -->", xmlSession)
                         ' Key and time are saved so the session can be reused later.
@@ -98,7 +89,7 @@ Friend Module HamQTH
                         Exit Sub
 
                     Case InStr(xml, "error") > 0
-                        dr = QRZData.Tables("session").Rows(0)
+                        dr = HamQTHData.Tables("session").Rows(0)
                         xmlError = QRZField(dr, "error")
                         If Len(xmlError) > 0 Then
                             If InStr(xmlError, "Callsign not found") > 0 Then
@@ -152,26 +143,19 @@ Friend Module HamQTH
 
     Private Sub WriteBox()
 
-        Dim Tbl As DataTable
         Dim dr As DataRow
-        Dim ver As Double
-        Dim fname As String = ""
-        Dim mname As String = ""
-        Dim lname As String = ""
+        Dim qslFlag As String = ""
         Dim fullname As String = ""
         Dim named As String = ""
         Dim family As String = ""
-        Dim OK As Boolean
 
-        If Not QRZData.Tables.Contains("search") Then
+        If Not HamQTHData.Tables.Contains("search") Then
             Exit Sub
         End If
 
         ' With no search row the window keeps the previous lookup.
-        If QRZData.Tables("search").Rows.Count = 0 Then Exit Sub
-        dr = QRZData.Tables("search").Rows(0)
-
-        LogRecord = ""
+        If HamQTHData.Tables("search").Rows.Count = 0 Then Exit Sub
+        dr = HamQTHData.Tables("search").Rows(0)
 
         ' Values are appended in a fixed order, and the empty AppendField calls keep slots for
         ' fields this service does not supply.
@@ -213,22 +197,21 @@ Friend Module HamQTH
         AppendField(QRZField(dr, "qsl_via"))
         AppendField("")      ' DX
         AppendField(QRZField(dr, "iota"))
-        fname = QRZField(dr, "qsl")
-        AppendField(fname)
-        QrzLookupForm.MqslLabel.Text = fname
-        fname = QRZField(dr, "lotw")
-        AppendField(fname)
-        QrzLookupForm.Llotw.Text = fname
-        fname = QRZField(dr, "eqsl")
-        AppendField(fname)
-        QrzLookupForm.EqslLabel.Text = fname
+        qslFlag = QRZField(dr, "qsl")
+        AppendField(qslFlag)
+        QrzLookupForm.MqslLabel.Text = qslFlag
+        qslFlag = QRZField(dr, "lotw")
+        AppendField(qslFlag)
+        QrzLookupForm.Llotw.Text = qslFlag
+        qslFlag = QRZField(dr, "eqsl")
+        AppendField(qslFlag)
+        QrzLookupForm.EqslLabel.Text = qslFlag
         ' The record is sent before the window labels below are filled.
         QrzLookupForm.SendtoLogger32()
 
         QrzLookupForm.Lcall.Text = QRZField(dr, "callsign")
         QrzLookupForm.Lfullname.Text = QRZField(dr, "adr_name")
         If Len(QRZField(dr, "nick")) > 0 Then
-            QrzLookupForm.NickName.Text = ""
             QrzLookupForm.NickName.Text = Chr(34) & QRZField(dr, "nick") & Chr(34)
         Else
             QrzLookupForm.NickName.Text = ""
@@ -243,7 +226,6 @@ Friend Module HamQTH
         QrzLookupForm.Llat.Text = QRZField(dr, "latitude")
         QrzLookupForm.Llon.Text = QRZField(dr, "longitude")
         QrzLookupForm.Lgrid.Text = QRZField(dr, "grid")
-        QrzLookupForm.Lcountry.Text = QRZField(dr, "country")
         QrzLookupForm.Lcounty.Text = QRZField(dr, "us_county")
         QrzLookupForm.Lefdate.Text = QRZField(dr, "lic_year")
         ' Fields this service does not return are blanked so an earlier lookup does not linger.
@@ -269,7 +251,7 @@ Friend Module HamQTH
             ' This is a process-wide setting and affects every later ServicePointManager
             ' connection.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
-            ' The Picture Tab in wndQRZLookup is used to display pictures
+            ' The Image tab in QrzLookupForm is used to display pictures
             QrzLookupForm.Imagepb.Image = GetPicture(QRZField(dr, "picture"))
         Else
             ' If the picture page exists remove it
@@ -295,8 +277,6 @@ Friend Module HamQTH
     ''' from Image.FromStream needs its stream for its whole lifetime.
     ''' </summary>
     Private Function GetPicture(ByVal url As String) As Image
-        Dim pb As PictureBox
-        Dim b As Bitmap
         Try
             url = Trim(url)
             Using wc As New WebClient
@@ -323,9 +303,9 @@ Friend Module HamQTH
         url = Replace(url, "yyyyy", cs)
         If Debugging Then DebugLog("GetCallsign URL  -> ", url & "     IsOnline= " & Str(isOnline))
         Dim session As String = xmlSession
-        callQRZ(url)
+        callHamQTH(url)
         ' It retries only if the login set isOnline. Otherwise it returns without writing the
-        ' window. A new session id means callQRZ logged in again, so the lookup is retried.
+        ' window. A new session id means callHamQTH logged in again, so the lookup is retried.
         If Not isOnline Then
             HamQTHdoLogin()
             If isOnline Then getCallsign(cs)
@@ -338,11 +318,7 @@ Friend Module HamQTH
 
     Private Sub getbio(ByVal cs As String)
         If cs.Length < 3 Then Exit Sub
-        Dim FilePath As String = ""
-        Dim url As String = ""
-        Dim despath As String = ""
-
-        url = HamQTHBaseBioURL
+        Dim url As String = HamQTHBaseBioURL
         url = Replace(url, "xxxxx", xmlSession)
         url = Replace(url, "yyyyy", cs)
         ' CoreWebView2 must already be initialised, or this throws.
@@ -356,8 +332,7 @@ Friend Module HamQTH
         url = Replace(url, "yyyyy", WebUtility.UrlEncode(Password))
         ' The URL is rebuilt with the password masked, so the real login URL is never logged.
         If Debugging Then DebugLog("DoLogin URL  -> ", Replace(Replace(HamQTHBaseLoginURL, "xxxxx", Username), "yyyyy", "*****") & "     IsOnline= " & Str(isOnline))
-        callQRZ(url)
-        If isOnline Then Exit Sub
+        callHamQTH(url)
 
     End Sub
 
