@@ -5,10 +5,6 @@ Imports System.Text
 
 Module QRZ
 
-    Dim wc As WebClient
-    Private strm As Stream
-    Private strm2 As Stream
-
     Private QRZData As DataSet = New DataSet("QData")
 
     ''' <summary>
@@ -40,8 +36,7 @@ Module QRZ
         Dim tempstr As String
         Dim url As String = QRZHTTPBaseCallsignURL
         url = Replace(url, "xxxxx", stmp)
-        Dim urlObj As Uri
-        urlObj = New Uri(url)
+        Dim urlObj As New Uri(url)
         ' Only plain http URLs are fetched. Any other scheme, https included, returns an empty
         ' string without a request.
         If urlObj.Scheme = Uri.UriSchemeHttp Then
@@ -129,7 +124,6 @@ Module QRZ
         LogRecord = ""
 
         Dim watch As Stopwatch = Stopwatch.StartNew
-        watch.Start()
 
         If InStr(Inputstr, "<!-- begin calldata -->") > 0 Then
 
@@ -725,8 +719,7 @@ Module QRZ
         Catch ex As Exception
             ' Network and parse failures end here, and isOnline keeps whatever value it had before
             ' this call.
-            Dim msg As String = ex.Message
-            MessageBox.Show(msg, "XML Error")
+            MessageBox.Show(ex.Message, "XML Error")
         End Try
     End Sub
 
@@ -763,7 +756,6 @@ Module QRZ
         Dim tempstr As String = ""
         Dim tmqsl As String = ""
         Dim bio As String = ""
-        Dim imgurl As String = ""
 
         If Not QRZData.Tables.Contains("Callsign") Then Return
         If QRZData.Tables("Callsign").Rows.Count = 0 Then Return
@@ -771,8 +763,6 @@ Module QRZ
         Application.DoEvents()
 
         Dim rowCS As DataRow = QRZData.Tables("Callsign").Rows(0)
-
-        LogRecord = ""
 
         LogRecord = QRZField(rowCS, "call")
 
@@ -849,7 +839,6 @@ Module QRZ
         QrzLookupForm.Lcall.Text = UCase(QRZField(rowCS, "call"))
         QrzLookupForm.Lfullname.Text = QRZField(rowCS, "fname") & " " & QRZField(rowCS, "name")
         If Len(QRZField(rowCS, "nickname")) > 0 Then
-            QrzLookupForm.NickName.Text = ""
             QrzLookupForm.NickName.Text = """" & QRZField(rowCS, "nickname") & """"
         Else
             QrzLookupForm.NickName.Text = ""
@@ -860,7 +849,6 @@ Module QRZ
         QrzLookupForm.Llat.Text = QRZField(rowCS, "lat")
         QrzLookupForm.Llon.Text = QRZField(rowCS, "lon")
         QrzLookupForm.Lgrid.Text = QRZField(rowCS, "grid")
-        QrzLookupForm.Lcountry.Text = QRZField(rowCS, "country")
         QrzLookupForm.Lcounty.Text = QRZField(rowCS, "county")
         QrzLookupForm.Lefdate.Text = QRZField(rowCS, "efdate")
         QrzLookupForm.Lexpdate.Text = QRZField(rowCS, "expdate")
@@ -936,8 +924,7 @@ Module QRZ
     ''' </summary>
     Public Sub getCallsign(ByVal cs As String)
         If cs.Length < 3 Then Return
-        Dim url As String
-        url = QRZXMLBaseCallsignURL
+        Dim url As String = QRZXMLBaseCallsignURL
         url = Replace(url, "xxxxx", xmlSession)
         If Debugging Then
             DebugLog("GetCallsign xmlsession  -> ", xmlSession)
@@ -970,10 +957,7 @@ Module QRZ
     Private Sub getbio(ByVal cs As String)
         Try
             If cs.Length < 3 Then Return
-            Dim bio As String = ""
-            Dim url As String = ""
-
-            url = QRZXMLBaseBioURL
+            Dim url As String = QRZXMLBaseBioURL
             url = Replace(url, "xxxxx", xmlSession)
             url = Replace(url, "yyyyy", cs)
             QrzLookupForm.BioBrowser.Source = New Uri(url)
@@ -983,8 +967,7 @@ Module QRZ
     End Sub
 
     Public Sub doLogin()
-        Dim url As String
-        url = QRZXMLBaseLoginURL
+        Dim url As String = QRZXMLBaseLoginURL
         url = Replace(url, "xxxxx", Username)
         ' The password is URL-encoded before it is placed in the URL.
         url = Replace(url, "yyyyy", WebUtility.UrlEncode(Password))
@@ -993,8 +976,6 @@ Module QRZ
             DebugLog("DoLogin URL  -> ", Replace(Replace(QRZXMLBaseLoginURL, "xxxxx", Username), "yyyyy", "*****") & "     IsOnline= " & Str(isOnline))
         End If
         callQRZ(url)
-        If isOnline Then
-        End If
     End Sub
 
 End Module
