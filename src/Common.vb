@@ -102,8 +102,7 @@ Module Common
     ''' <param name="Setting"></param>
     ''' <remarks></remarks>
     Public Sub SaveSettings(ByRef key As String, ByRef Setting As String)
-        Dim FilePath As String = Common.iniFileName
-        writeIni(FilePath, "Settings", key, Setting)
+        writeIni(iniFileName, "Settings", key, Setting)
     End Sub
 
     ''' <summary>
@@ -114,8 +113,7 @@ Module Common
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetSettings(ByRef key As String, ByRef defaultsetting As String) As String
-        Dim FilePath As String = Common.iniFileName
-        GetSettings = ReadIni(FilePath, "Settings", key, defaultsetting)
+        GetSettings = ReadIni(iniFileName, "Settings", key, defaultsetting)
 
         If GetSettings = "" Then GetSettings = defaultsetting
 
@@ -132,8 +130,7 @@ Module Common
     ''' <remarks>Called by SaveSettings to save the actual
     ''' change to the ini file</remarks>
     Public Sub writeIni(iniFileName As String, Section As String, ParamName As String, ParamVal As String)
-
-        Dim sResult As Integer = WritePrivateProfileString(Section, ParamName, ParamVal, iniFileName)
+        WritePrivateProfileString(Section, ParamName, ParamVal, iniFileName)
     End Sub
 
     ''' <summary>
@@ -149,9 +146,8 @@ Module Common
 
         Dim Returned As String = Space$(1024)
 
-        Dim Res As Long
-        Res = GetPrivateProfileString(Section, ParamName, ParamDefault, Returned, Len(Returned), IniFileName)
-        ReadIni = Left(Returned, CInt(Res))
+        Dim Res As Integer = GetPrivateProfileString(Section, ParamName, ParamDefault, Returned, Len(Returned), IniFileName)
+        ReadIni = Left(Returned, Res)
     End Function
 
     ''' <summary>
@@ -164,7 +160,6 @@ Module Common
             Dim strOutput As String
             Dim strFileName As String
             Dim Start As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew
-            Start.Start()
             strFileName = Common.iniFileName
 
             If Dir(strFileName) = "" Then
@@ -202,7 +197,6 @@ Module Common
                 End Using
             End If
 
-            strOutput = ""
             Start.Stop()
             If Debugging = True Then DebugLog("Checkforini Total Time -> ", CStr(Start.Elapsed.TotalMilliseconds) + "ms")
         Catch ex As Exception
@@ -212,8 +206,6 @@ Module Common
 
     Public Sub initialize()
         Dim TmpTime As Date
-        Dim Tmp As String
-        Dim tmp1 As String
         Dim Start As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew
 Startover:
         Start.Restart()
@@ -221,32 +213,20 @@ Startover:
         ErrorLogFilename = AppPath & "\L32LookupsErrorLog.txt"
         If Dir(iniFileName) = "" Then CheckforInIfile()
 
-        Tmp = "LookupType"
-        tmp1 = "QRZHttp"
+        LookupType = GetSettings("LookupType", "QRZHttp")
 
-        LookupType = GetSettings(Tmp, tmp1)
-
-        tmp1 = "LookupNum"
-        Tmp = CStr(0)
-        LookupNum = CShort(GetSettings(tmp1, Tmp))
+        LookupNum = CShort(GetSettings("LookupNum", "0"))
 
         If LookupNum = 2 Then LookupNum = 1
 
-        Tmp = "L32Folder"
-        tmp1 = ""
-        strL32Folder = GetSettings(Tmp, tmp1)
-        If strL32Folder = "" Then strL32Folder = CStr(Common.GetL32Folder())
+        strL32Folder = GetSettings("L32Folder", "")
+        If strL32Folder = "" Then strL32Folder = GetL32Folder()
         If Right(strL32Folder, 1) = "\" Then strL32Folder = Left(strL32Folder, Len(strL32Folder) - 1)
-        tmp1 = "L32Folder"
-        SaveSettings(tmp1, strL32Folder)
+        SaveSettings("L32Folder", strL32Folder)
 
-        tmp1 = "Username" & LookupNum
-        Tmp = ""
-        Username = GetSettings(tmp1, Tmp)
+        Username = GetSettings("Username" & LookupNum, "")
 
-        Tmp = "Password" & LookupNum
-        tmp1 = ""
-        Password = GetSettings(Tmp, tmp1)
+        Password = GetSettings("Password" & LookupNum, "")
 
 
         If Username = "" Or Password = "" Then
@@ -267,47 +247,25 @@ Startover:
         End If
         If Debugging = True Then DebugLog("Username and Password Loaded -> ", "Username= " & Username & "     Password= ********")
 
-        tmp1 = "QRZXMLLoginURL"
-        Tmp = ""
-        QRZXMLBaseLoginURL = GetSettings(tmp1, Tmp)
+        QRZXMLBaseLoginURL = GetSettings("QRZXMLLoginURL", "")
         If QRZXMLBaseLoginURL = "" Then
-            Tmp = "QRZHTTPCallsignURL"
-            tmp1 = "http://www.qrz.com/db/xxxxx"
-            SaveSettings(Tmp, tmp1)
+            SaveSettings("QRZHTTPCallsignURL", "http://www.qrz.com/db/xxxxx")
+            SaveSettings("QRZXMLCallsignURL", "http://xmldata.qrz.com/xml/current/?s=xxxxx;callsign=yyyyy")
+            SaveSettings("QRZXMLBioURL", "http://xmldata.qrz.com/xml/current/?s=xxxxx;html=yyyyy")
+            SaveSettings("QRZXMLLoginURL", "http://xmldata.qrz.com/xml/current/?username=xxxxx;password=yyyyy")
 
-            tmp1 = "QRZXMLCallsignURL"
-            Tmp = "http://xmldata.qrz.com/xml/current/?s=xxxxx;callsign=yyyyy"
-            SaveSettings(tmp1, Tmp)
-
-            Tmp = "QRZXMLBioURL"
-            tmp1 = "http://xmldata.qrz.com/xml/current/?s=xxxxx;html=yyyyy"
-            SaveSettings(Tmp, tmp1)
-
-            tmp1 = "QRZXMLLoginURL"
-            Tmp = "http://xmldata.qrz.com/xml/current/?username=xxxxx;password=yyyyy"
-            SaveSettings(tmp1, Tmp)
-
-
-            Tmp = "QRZXMLLoginURL"
-            tmp1 = ""
-            QRZXMLBaseLoginURL = GetSettings(Tmp, tmp1)
+            QRZXMLBaseLoginURL = GetSettings("QRZXMLLoginURL", "")
 
         End If
         If Debugging = True Then DebugLog("QRZXMLBaseLoginURL -> ", QRZXMLBaseLoginURL)
 
-        tmp1 = "QRZXMLCallsignURL"
-        Tmp = ""
-        QRZXMLBaseCallsignURL = GetSettings(tmp1, Tmp)
+        QRZXMLBaseCallsignURL = GetSettings("QRZXMLCallsignURL", "")
         If Debugging = True Then DebugLog("QRZXMLBaseCallsignURL -> ", QRZXMLBaseCallsignURL)
 
-        Tmp = "QRZXMLBioURL"
-        tmp1 = ""
-        QRZXMLBaseBioURL = GetSettings(Tmp, tmp1)
+        QRZXMLBaseBioURL = GetSettings("QRZXMLBioURL", "")
         If Debugging = True Then DebugLog("QRZXMLBaseBioURL -> ", QRZXMLBaseBioURL)
 
-        tmp1 = "QRZHTTPCallsignURL"
-        Tmp = ""
-        QRZHTTPBaseCallsignURL = GetSettings(tmp1, Tmp)
+        QRZHTTPBaseCallsignURL = GetSettings("QRZHTTPCallsignURL", "")
         If Debugging = True Then DebugLog("QRZHTTPBaseCallsignURL -> ", QRZHTTPBaseCallsignURL)
 
         HamQTHBaseLoginURL = GetSettings("HamQTHLoginURL", "http://www.hamqth.com/xml.php?u=xxxxx&p=yyyyy")
@@ -316,14 +274,10 @@ Startover:
 
 
         If LookupNum = 1 Then ' XML lookup: check the session and log in again if necessary
-            Tmp = "XMLSessionKey"
-            tmp1 = ""
-            xmlSession = GetSettings(Tmp, tmp1)
+            xmlSession = GetSettings("XMLSessionKey", "")
             If Debugging = True Then DebugLog("xmlSession -> ", If(xmlSession = "" Or xmlSession = "Not Set", xmlSession, "********"))
 
-            tmp1 = "XMLSessionTime"
-            Tmp = CStr(Now)
-            TmpTime = CDate(GetSettings(tmp1, Tmp))
+            TmpTime = CDate(GetSettings("XMLSessionTime", CStr(Now)))
             If Debugging = True Then DebugLog("TmpTime -> ", CStr(TmpTime))
 
 
@@ -534,58 +488,40 @@ Startover:
 
     Public Sub AutoCheckforUpdate()
 
-        Dim fileName As String
-        Dim VERSIONFILE As String
-        Dim Tmp As String = ""
-        Dim htmlCodeStr As String = ""
-        Dim UpDateAvailableChecked As String = ""
         Dim LastUpDateCheck As Date
         Dim Ver As String
-        Dim lookupsVer As String
+        Dim lookupsVer As String = ""
         Dim remoteVer As Version = Nothing
 
-        Tmp = "LastUpdateCheck"
-        UpDateAvailableChecked = "01/04/2009"
-        LastUpDateCheck = CDate(GetSettings(Tmp, UpDateAvailableChecked))
+        LastUpDateCheck = CDate(GetSettings("LastUpdateCheck", "01/04/2009"))
         If Debugging = True Then DebugLog("Start AutoCheckforUpdate " & Date.Now.ToString("d") & " -> ",
                                           DateDiff("d", LastUpDateCheck, Date.Now.ToString("d")))
         If DateDiff("d", LastUpDateCheck, Date.Now.ToString("d")) > 0 Then
 
-
-            fileName = "http://www.lookups-updates.example/files/LookupsVer.txt"
-
-            VERSIONFILE = Application.ProductVersion.ToString
-            Ver = Split(VERSIONFILE, "+")(0) ' build metadata after "+" does not count
+            Ver = Split(Application.ProductVersion, "+")(0) ' build metadata after "+" does not count
 
             Using wClient As New WebClient
                 Try
-                    htmlCodeStr = wClient.DownloadString(fileName)
+                    lookupsVer = wClient.DownloadString("http://www.lookups-updates.example/files/LookupsVer.txt")
                 Catch wex As WebException
 
-                    Dim errorMessage = wex.Message.ToString
-                    MsgBox("While checking for an update the following error was returned" & Chr(13) & errorMessage)
-                    DebugLog("Common.AutoCheckforUpdate Connecting to lookups-updates.example Failed. Exiting.", errorMessage)
+                    MsgBox("While checking for an update the following error was returned" & vbCr & wex.Message)
+                    DebugLog("Common.AutoCheckforUpdate Connecting to lookups-updates.example Failed. Exiting.", wex.Message)
 
                     Exit Sub
                 End Try
-
-                lookupsVer = htmlCodeStr
             End Using
 
             lookupsVer = Trim(lookupsVer)
 
             If Not Version.TryParse(lookupsVer, remoteVer) OrElse remoteVer <= New Version(Ver) Then
                 QrzLookupForm.StatusLabel.Text = "No New Updates available."
-                UpDateAvailableChecked = "UpdateAvailable"
-                Common.SaveSettings(UpDateAvailableChecked, False)
-                UpDateAvailableChecked = "LastUpdateCheck"
-                Common.SaveSettings(UpDateAvailableChecked, Date.Now.ToString("d"))
+                Common.SaveSettings("UpdateAvailable", False)
+                Common.SaveSettings("LastUpdateCheck", Date.Now.ToString("d"))
                 UpDateAvailable = False
             Else
-                UpDateAvailableChecked = "UpdateAvailable"
-                Common.SaveSettings(UpDateAvailableChecked, True)
-                UpDateAvailableChecked = "LastUpdateCheck"
-                Common.SaveSettings(UpDateAvailableChecked, Date.Now.ToString("d"))
+                Common.SaveSettings("UpdateAvailable", True)
+                Common.SaveSettings("LastUpdateCheck", Date.Now.ToString("d"))
                 UpDateAvailable = True
 
                 If UpDateAvailable = True Then
@@ -605,47 +541,33 @@ Startover:
     End Sub
 
     Public Sub CheckForUpdates()
-        Dim fileName As String
-        Dim VERSIONFILE As String
-        Dim tmp1 As String = "http://www.lookups-updates.example/files/LookupsVer.txt"
-        Dim htmlCodeStr As String = ""
         Dim Ver As String
-        Dim lookupsVer As String
+        Dim lookupsVer As String = ""
         Dim remoteVer As Version = Nothing
 
-        fileName = tmp1
-        VERSIONFILE = Application.ProductVersion.ToString
-        Ver = Split(VERSIONFILE, "+")(0) ' build metadata after "+" does not count
+        Ver = Split(Application.ProductVersion, "+")(0) ' build metadata after "+" does not count
 
         Using wClient As New WebClient
             Try
-                htmlCodeStr = wClient.DownloadString(fileName)
+                lookupsVer = wClient.DownloadString("http://www.lookups-updates.example/files/LookupsVer.txt")
             Catch wex As WebException
-                Dim response = wex.Message.ToString
-                MsgBox("While checking for an update the following error was returned" & Chr(13) & response)
-                DebugLog("Common.AutoCheckforUpdate Connecting to lookups-updates.example Failed. Exiting.", response)
+                MsgBox("While checking for an update the following error was returned" & vbCr & wex.Message)
+                DebugLog("Common.AutoCheckforUpdate Connecting to lookups-updates.example Failed. Exiting.", wex.Message)
 
                 Exit Sub
             End Try
-
-            lookupsVer = htmlCodeStr
         End Using
 
         lookupsVer = Trim(lookupsVer)
         If Not Version.TryParse(lookupsVer, remoteVer) OrElse remoteVer <= New Version(Ver) Then
             QrzLookupForm.StatusLabel.Text = "No New Updates available."
-            tmp1 = "UpdateAvailable"
-            Common.SaveSettings(tmp1, False)
-            tmp1 = "LastUpdateCheck"
-            Common.SaveSettings(tmp1, Date.Now.ToString("d"))
+            Common.SaveSettings("UpdateAvailable", False)
+            Common.SaveSettings("LastUpdateCheck", Date.Now.ToString("d"))
             QrzLookupForm.lblUpdate.Visible = False
 
         Else
-            tmp1 = "UpdateAvailable"
-
-            Common.SaveSettings(tmp1, True)
-            tmp1 = "LastUpdateCheck"
-            Common.SaveSettings(tmp1, Date.Now.ToString("d"))
+            Common.SaveSettings("UpdateAvailable", True)
+            Common.SaveSettings("LastUpdateCheck", Date.Now.ToString("d"))
 
             UpDateAvailable = True
 
@@ -664,9 +586,9 @@ Startover:
         If Debugging = True Then DebugLog("End CheckforUpdates " & Now & " -> ", "")
     End Sub
 
-    Private Function GetL32Folder() As Object
+    Private Function GetL32Folder() As String
         Dim Path As String
-        Dim L32Folder As Object
+        Dim L32Folder As String
 
         Path = CStr(Microsoft.Win32.Registry.GetValue _
                         (
@@ -1024,14 +946,14 @@ SKIPRULES:
     ''' <param name="SCall"></param>
     ''' <returns>SCall Swapped around</returns>
     Private Function SwapCall(SCall As String) As String
-        Dim LCall As Long
+        Dim LCall As Integer
 
         SwapCall = SCall
 
         LCall = InStr(SCall, "/")
 
         If LCall > 0 Then
-            SwapCall = Right(SCall, CInt(Len(SCall) - LCall)) & "/" & Left(SCall, CInt(LCall - 1))
+            SwapCall = Right(SCall, Len(SCall) - LCall) & "/" & Left(SCall, LCall - 1)
         End If
     End Function
 
@@ -1039,9 +961,7 @@ SKIPRULES:
     Public Sub connectToLogger32()
         ' This can be call when either Logger32 app is started or Lookups is started
         ' or either app loses track of the other and need to reconnect
-        Dim lpClassName As String = Nothing
-        Dim lpWindowName As String = "Logger32" '  main window caption
-        L32Hwnd = CInt(FindWindow(lpClassName, lpWindowName))
+        L32Hwnd = FindWindow(Nothing, "Logger32") '  main window caption
 
         With QrzLookupForm ' Lookups Form
 
