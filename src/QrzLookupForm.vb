@@ -112,16 +112,15 @@ Partial Public Class QrzLookupForm
 			End If
 			' send for the build that uses RegMessage to connect.
 			If L32Hwnd > 0 Then
-				PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), CType(20, IntPtr), 0)
+				PostMessage(L32Hwnd, L32Msg, 20, 0)
 			End If
 			' send a second time for the build that does NOT use RegMessage to connect.
 			If L32Hwnd > 0 Then
-				PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), CType(20, IntPtr), 0)
+				PostMessage(L32Hwnd, L32Msg, 20, 0)
 			End If
 			'   clear info for next send
 			LookupComplete = True
 			LogRecord = ""
-			Registertext = ""
 			LookupCall = ""
 			SearchString = ""
 			WebSource.Text = ""
@@ -129,10 +128,9 @@ Partial Public Class QrzLookupForm
 			txtURL.Text = ""
 			FoundCalldata = False
 			If L32Hwnd > 0 Then AppActivate("Logger32")
-			If Debugging Then DebugLog("HandleHTTP Lookup Complete.. complete -->", CStr(_stopwatch.ElapsedMilliseconds & "ms"))
+			If Debugging Then DebugLog("HandleHTTP Lookup Complete.. complete -->", _stopwatch.ElapsedMilliseconds & "ms")
 			' Restart zeroes the stopwatch and starts it again, so the next lookup is timed from
 			' this point.
-			_stopwatch.Stop()
 			_stopwatch.Restart()
 			' UpdateTimer_Tick switches the timer off before checking, so each completed send
 			' leads to one update check.
@@ -276,9 +274,7 @@ Partial Public Class QrzLookupForm
 		DebugLog("Debugging= -->", CStr(Debugging))
 	End Sub
 	Private Sub Lemail_Click(sender As Object, e As EventArgs) Handles Lemail.Click
-		Dim sbEMail As System.Text.StringBuilder = New System.Text.StringBuilder()
-		sbEMail.Append("mailto:").Append(Lemail.Text)
-		Process.Start(sbEMail.ToString())
+		Process.Start("mailto:" & Lemail.Text)
 	End Sub
 
 	Private Sub Lemail_MouseEnter(sender As Object, e As EventArgs) Handles Lemail.MouseEnter
@@ -293,8 +289,8 @@ Partial Public Class QrzLookupForm
 		Try
 			' Val reads only the leading number, so text with no number gives 0 and the map
 			' centres on 0,0.
-			Dim lat As Double = Convert.ToDouble(Val(Llat.Text))
-			Dim lon As Double = Convert.ToDouble(Val(Llon.Text))
+			Dim lat As Double = Val(Llat.Text)
+			Dim lon As Double = Val(Llon.Text)
 
 			GMapControl1.Refresh()
 
@@ -313,7 +309,7 @@ Partial Public Class QrzLookupForm
 
 			Dim mymarker = New GMap.NET.WindowsForms.Markers.GMarkerGoogle(New GMap.NET.PointLatLng(lat, lon), GMap.NET.WindowsForms.Markers.GMarkerGoogleType.blue)   ' Marker on my QTH
 
-			mymarker.ToolTipText = String.Format(UCase(Lcall.Text))                                                                                               'Set Tool Tip Text
+			mymarker.ToolTipText = UCase(Lcall.Text)                                                                            'Set Tool Tip Text
 			myOverlay.Markers.Add(mymarker)                                                                                     'Add My Marker
 			mymarker.ToolTipMode = GMap.NET.WindowsForms.MarkerTooltipMode.Always                                               'Always show tooltip
 			' Old overlays are cleared, so only this station's marker shows.
@@ -368,7 +364,7 @@ Partial Public Class QrzLookupForm
 
 		' change working directory to the update directory
 		Dim startInfo = New ProcessStartInfo With {.WorkingDirectory = AppPath + "\Update", .FileName = AppPath + "\L32LookupsUpdater.exe"}
-		Dim update As Process = Process.Start(startInfo)
+		Process.Start(startInfo)
 
 	End Sub
 
@@ -398,17 +394,17 @@ Partial Public Class QrzLookupForm
 		'  If any file exists, take it out now
 		If Directory.Exists(installFolder) Then ' directory exists, delete any existing download
 			' ChDir changes the process-wide current directory to Update in both branches.
-			ChDir(AppPath & "\Update")
+			ChDir(installFolder)
 			updateFile = installFolder & "\L32LookupsInstall.msi"
 			If File.Exists(updateFile) Then
 				File.Delete(updateFile)
 			End If
 		Else
-			MkDir(AppPath & "\Update")
-			ChDir(AppPath + "\Update")
+			MkDir(installFolder)
+			ChDir(installFolder)
 		End If
 		' Clears attributes such as read-only or hidden on the folder.
-		SetAttr(AppPath & "\Update", FileAttribute.Normal)
+		SetAttr(installFolder, FileAttribute.Normal)
 	End Sub
 
 	Private Sub FinishUpgrade()
@@ -582,7 +578,7 @@ Partial Public Class QrzLookupForm
 				AppendDataField("CALL", txtCallsign.Text)
 				' WM_SETTEXT writes the record straight into the logger's text box: trimmed,
 				' upper-cased, with " <APP_TAB>" appended.
-				SendMessage(CType(Logger32TextBoxhWnd, IntPtr),
+				SendMessage(Logger32TextBoxhWnd,
 				WM_SETTEXT,
 				0,
 				Trim(UCase(LoggerInput)) & " <APP_TAB>")
@@ -593,20 +589,18 @@ Partial Public Class QrzLookupForm
 	End Sub
 
 	Private Sub ConnectTimer_Tick(sender As Object, e As EventArgs) Handles ConnectTimer.Tick
-		Dim hWnd As Int32
 		' While the interval equals absentRetry, each tick polls for the Logger32 window. Once
 		' the window is found, the timer stops and a connect request goes out with wParam 1 and
 		' LookupsHwnd.
 		If ConnectTimer.Interval = absentRetry Then
-			hWnd = FindWindow(Nothing, "Logger32")
-			L32Hwnd = hWnd
+			L32Hwnd = FindWindow(Nothing, "Logger32")
 
 			If L32Hwnd = 0 Then Exit Sub
 			Me.Text = "Found Logger32"
 
 			ConnectTimer.Enabled = False
 
-			PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
+			PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
 
 		Else
 			' Each tick here moves L32Msg one step along "Logger32 1" to "5" and posts again, then
@@ -614,19 +608,19 @@ Partial Public Class QrzLookupForm
 			' is posted.
 			If L32Msg = RegisterWindowMessage("Logger32 1") Then
 				L32Msg = RegisterWindowMessage("Logger32 2")
-				PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
+				PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
 			Else
 				If L32Msg = RegisterWindowMessage("Logger32 2") Then
 					L32Msg = RegisterWindowMessage("Logger32 3")
-					PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
+					PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
 				Else
 					If L32Msg = RegisterWindowMessage("Logger32 3") Then
 						L32Msg = RegisterWindowMessage("Logger32 4")
-						PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
+						PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
 					Else
 						If L32Msg = RegisterWindowMessage("Logger32 4") Then
 							L32Msg = RegisterWindowMessage("Logger32 5")
-							PostMessage(CType(L32Hwnd, IntPtr), CUInt(L32Msg), 1, LookupsHwnd)
+							PostMessage(L32Hwnd, L32Msg, 1, LookupsHwnd)
 						Else
 							If L32Msg = RegisterWindowMessage("Logger32 5") Then
 								ConnectTimer.Enabled = False
