@@ -647,6 +647,11 @@ Partial Public Class QrzLookupForm
 
 	End Sub
 
+	Private Sub txtCallsign_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtCallsign.KeyPress
+		' Enter has already started the lookup in PreviewKeyDown: its line break is kept out of the box.
+		e.Handled = (e.KeyChar = ControlChars.Cr)
+	End Sub
+
 	Private Sub QrzLookupForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 		AppPath = Application.StartupPath
 		iniFileName = AppPath & "\L32Lookups.ini"
